@@ -710,7 +710,7 @@ quitpoint:
         obnPredefinedCatchment.Checked = True
     End Sub
 
-    Private Sub chkWatershed_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub chkWatershed_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkWatershed.CheckedChanged
         If chkWatershed.Checked = True Then
             obnWatershed.Enabled = True
             obnCatchment.Enabled = True

@@ -1,0 +1,113 @@
+Imports System.Reflection
+Imports Mono.Data.Sqlite
+
+''' <summary>
+''' Answers the program's modal dialogs while they are open: message boxes (each text is kept in
+''' Messages) and file dialogs. respond gets a message's text or a file dialog's title and returns
+''' the button to click, or the file name to fill in; Nothing clicks OK or Yes, or Cancel.
+''' </summary>
+Friend Class Dialogs
+    Implements IDisposable
+    Public ReadOnly Messages As New List(Of String)
+    Public ReadOnly Titles As New List(Of String)
+    Private ReadOnly timer As New Timer With {.Interval = 100}
+    Private ReadOnly respond As Func(Of String, String)
+    Private ReadOnly handled As New HashSet(Of Form)
+
+    Public Sub New(Optional ByVal respond As Func(Of String, String) = Nothing)
+        Me.respond = If(respond, Function(s) Nothing)
+        AddHandler timer.Tick, AddressOf Tick
+        timer.Start()
+    End Sub
+
+    Private Sub Tick(ByVal sender As Object, ByVal e As EventArgs)
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
+            If handled.Contains(f) OrElse Not f.Visible Then Continue For
+            Dim kind As String = f.GetType().Name
+            If kind = "MessageBoxForm" Then
+                handled.Add(f)
+                Dim text As String = CStr(f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f))
+                Messages.Add(text)
+                Click(f, If(respond(text), "OK"), "Yes")
+            ElseIf kind = "DialogForm" Then
+                handled.Add(f)
+                Titles.Add(f.Text)
+                Dim answer As String = respond(f.Text)
+                If answer Is Nothing Then
+                    Click(f, "Cancel")
+                Else
+                    Dim names = f.Controls.OfType(Of ComboBox)().Where(Function(c) c.DropDownStyle <> ComboBoxStyle.DropDownList)
+                    names.First().Text = answer
+                    Click(f, "Open", "Save")
+                End If
+            End If
+        Next
+    End Sub
+
+    Private Shared Sub Click(ByVal f As Form, ByVal ParamArray names() As String)
+        For Each name As String In names
+            Dim b As Button = f.Controls.OfType(Of Button)().FirstOrDefault(Function(x) x.Text = name)
+            If b IsNot Nothing Then b.PerformClick() : Return
+        Next
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        timer.Stop()
+        timer.Dispose()
+    End Sub
+End Class
+
+''' <summary>A fresh working folder holding data.mdb made from the schema and the sample data.</summary>
+Friend Module Work
+    Public ReadOnly Here As String = AppDomain.CurrentDomain.BaseDirectory
+
+    Public Function NewFolder(Optional ByVal withDatabase As Boolean = True) As String
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "prio-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(dir)
+        If withDatabase Then MakeDatabase(Path.Combine(dir, "data.mdb"))
+        Environment.CurrentDirectory = dir
+        Return dir
+    End Function
+
+    Public Sub MakeDatabase(ByVal file As String)
+        SqliteConnection.CreateFile(file)
+        Using conn As New SqliteConnection("Data Source=" & file)
+            conn.Open()
+            For Each script As String In {"schema.sql", Path.Combine("data", "sample.sql")}
+                Using cmd As New SqliteCommand(IO.File.ReadAllText(Path.Combine(Here, script)), conn)
+                    cmd.ExecuteNonQuery()
+                End Using
+            Next
+        End Using
+    End Sub
+
+    ''' <summary>Rows of a query on the working folder's data.mdb.</summary>
+    Public Function Query(ByVal sql As String, Optional ByVal file As String = "data.mdb") As List(Of Object())
+        Dim rows As New List(Of Object())
+        Using conn As New SqliteConnection("Data Source=" & file)
+            conn.Open()
+            Using cmd As New SqliteCommand(sql, conn), reader = cmd.ExecuteReader()
+                While reader.Read()
+                    Dim row(reader.FieldCount - 1) As Object
+                    reader.GetValues(row)
+                    rows.Add(row)
+                End While
+            End Using
+        End Using
+        Return rows
+    End Function
+
+    ''' <summary>The program's main window as the program makes it, shown (its Load runs).</summary>
+    Public Function ShowMain() As Global.Prioritization.frmMain
+        Dim main As Global.Prioritization.frmMain = Global.Prioritization.My.MyProject.Forms.frmMain
+        main.Show()
+        Return main
+    End Function
+
+    Public Sub CloseAll()
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
+            f.Close()
+            f.Dispose()
+        Next
+    End Sub
+End Module
