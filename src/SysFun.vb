@@ -18,6 +18,18 @@ Module SysFun
         OpenFileDialog1 = Nothing
     End Function
 
+    ''' <summary>
+    ''' Opens a page or a URL in the browser. Mono's shell execute stops before it reaches xdg-open,
+    ''' so off Windows xdg-open is started directly, with the path's separators made '/'.
+    ''' </summary>
+    Sub ShellOpen(ByVal target As String)
+        If Environment.OSVersion.Platform = PlatformID.Unix Then
+            Process.Start("xdg-open", """" & target.Replace("\", "/") & """")
+        Else
+            Process.Start(target)
+        End If
+    End Sub
+
 
     ''' <summary>
     ''' Formats a number as a right-aligned string of a given width

@@ -94,7 +94,7 @@ Partial Public Class frmMain
 
     Private Sub ViewHelpToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ViewHelpToolStripMenuItem.Click
         Dim curdir As String = My.Computer.FileSystem.CurrentDirectory & "\"
-        Process.Start("http://www.docs.example/swpp/priority_manual30.pdf")
+        ShellOpen("http://www.docs.example/swpp/priority_manual30.pdf")
     End Sub
 
     Private Sub chkQueryOnline_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkQueryOnline.CheckedChanged

@@ -162,11 +162,12 @@ Partial Public Class frmMain
                 ' -1 marks "no samples" so the record gets "NoData" instead of "0/0".
                 PURTotal = -1
             Else
-                PURTotal = arrPURtmp.Length
+                ' FILLbyMDB's array is 1-based, so the sample count is one less than its length.
+                PURTotal = arrPURtmp.Length - 1
                 ' The scan runs from the end and stops at the first zero, so it counts only the
                 ' nonzero values after the last zero. This relies on ascending order. For example,
                 ' {0, 0, 0.2, 1.5, 3} with benchmark 1 gives DFlocal "3/5" and BElocal "2/5".
-                For i = (PURTotal - 1) To 0 Step -1 'from the largest to the lowest to find the first detect
+                For i = PURTotal To 0 Step -1 'from the largest to the lowest to find the first detect
                     If arrPURtmp(i) = 0 Then
                         Exit For
                     Else

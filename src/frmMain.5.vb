@@ -647,7 +647,7 @@ MsgAbort1:
         TryProcess.UseShellExecute = True
         TryProcess.WindowStyle = ProcessWindowStyle.Normal
         objApplication.StartInfo = TryProcess
-        objApplication.Start()
+        ShellOpen(TryProcess.FileName)
 
     End Sub
 

@@ -144,7 +144,7 @@ Partial Public Class frmMain
     Private Sub ProjectHomepageToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ProjectHomepageToolStripMenuItem.Click
         Dim strPath As String
         strPath = My.Computer.FileSystem.CurrentDirectory & "\"
-        System.Diagnostics.Process.Start("http://www.agency.example/docs/emon/surfwtr/monitoring_methods.htm")
+        ShellOpen("http://www.agency.example/docs/emon/surfwtr/monitoring_methods.htm")
     End Sub
 
     Private Sub chkProbability4UseRanking_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkProbability4UseRanking.CheckedChanged

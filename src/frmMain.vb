@@ -535,7 +535,7 @@ EndSysIni:
         psi.UseShellExecute = True
         psi.WindowStyle = System.Diagnostics.ProcessWindowStyle.Normal
         ProcessHTM.StartInfo = psi
-        ProcessHTM.Start()
+        ShellOpen(psi.FileName)
     End Sub
 
     Private Function CleanToxixityValue(ByVal x As String, ByRef strFlag As String) As Double

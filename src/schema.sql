@@ -4,3 +4,40 @@
 
 -- The latest PUR year; the start fills the year boxes from it.
 CREATE TABLE lastPURyear (YEAR1 INTEGER);
+
+-- PUR data by year, one table a year named pPURyyyy (pPUR2014, ...), made by Download or Import:
+--   chem_code INTEGER, site_code INTEGER, prodno INTEGER, county_cd TEXT, month1 INTEGER,
+--   totlbs DOUBLE (pounds of active ingredient), mtrs TEXT (meridian, township, range, section).
+
+-- Chemical codes reported under another code (CHEM_CODE becomes CHEM_CODE2).
+CREATE TABLE lumping (CHEM_CODE INTEGER, CHEM_CODE2 INTEGER);
+CREATE TABLE lumping_or (CHEM_CODE INTEGER, CHEM_CODE2 INTEGER);
+-- Chemicals left out of the ranking unless the screening list is bypassed.
+CREATE TABLE screening (CHEM_CODE INTEGER);
+-- Chemical names by PUR chemical code.
+CREATE TABLE Chemical_local (CHEM_CODE INTEGER, CHEMNAME TEXT);
+
+-- Toxicity benchmarks (ug/L; -1 or empty when missing) by PUR chemical code, or by PPDBID for a
+-- degradate; the run writes the working columns from toxTemp on.
+CREATE TABLE PUR_PPDB_IDmap (
+    CHEM_CODE INTEGER, PPDBID INTEGER, PPDBNAME TEXT, notes TEXT,
+    BMA DOUBLE, BMAflag TEXT, BMC DOUBLE, BMCflag TEXT, PPDBBEA DOUBLE, PPDBBEC DOUBLE,
+    BMDWS DOUBLE, BMAH DOUBLE, BMCH DOUBLE, MONISTATE INTEGER,
+    toxTemp DOUBLE, rankTemp INTEGER, flagTemp TEXT, APMD_WATR BOOLEAN, APMD_LRSK BOOLEAN,
+    Phase2 BOOLEAN, Degradate BOOLEAN, DFlocal TEXT, BElocal TEXT);
+
+-- Chemical properties (PPDB): half-life in water (days), the Phase-2 screens, and degradates
+-- (MetN of them, PPDBIDs in MetID1..MetID5).
+CREATE TABLE PPDBsimple (
+    CHEM_CODE INTEGER, PPDBID INTEGER, PPDBNAME TEXT, HLWD DOUBLE,
+    RUNF_SOLB BOOLEAN, RUNF_SEDT BOOLEAN, MOBL_SOLB BOOLEAN, LOW_KOW BOOLEAN,
+    VOLT_SOIL BOOLEAN, VOLT_WATR BOOLEAN, PERS_SOLB BOOLEAN, PERS_SEDT BOOLEAN,
+    QuickDeg BOOLEAN, MetN INTEGER, MetID1 INTEGER, MetID2 INTEGER, MetID3 INTEGER,
+    MetID4 INTEGER, MetID5 INTEGER);
+
+-- Products: applied to water, low-risk use sites, low-risk application methods.
+CREATE TABLE prod_apmd_lrsk2 (PRODNO INTEGER, WATERAPP BOOLEAN, SITE_LRSK BOOLEAN, APMD_LRSK BOOLEAN);
+CREATE TABLE prod_appl_method (PRODNO INTEGER, applmeth_cd TEXT);
+
+-- Surface-water monitoring results for the site-specific analysis.
+CREATE TABLE SURFtmp (year1 INTEGER, month1 INTEGER, COUNTY_CD TEXT, SITE_CODE TEXT, CHEM_CODE INTEGER, CONC_PPB DOUBLE);

@@ -201,7 +201,8 @@ Namespace DAO
                 Dim stored As QueryResult = db.ReadQuery("SELECT * FROM [" & table & "] WHERE rowid=@p0", Nothing, {id})
                 Dim row(Names.Count - 1) As Object
                 For i As Integer = 0 To Names.Count - 1
-                    Dim j As Integer = stored.Names.FindIndex(Function(n) String.Equals(n, Names(i), StringComparison.OrdinalIgnoreCase))
+                    Dim name As String = Names(i)
+                    Dim j As Integer = stored.Names.FindIndex(Function(n) String.Equals(n, name, StringComparison.OrdinalIgnoreCase))
                     row(i) = If(j < 0, buffer(i), Database.FromDb(stored.Rows(0)(j), Types(i)))
                 Next
                 rows.Add(row)

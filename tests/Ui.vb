@@ -12,10 +12,13 @@ Friend Class Dialogs
     Public ReadOnly Titles As New List(Of String)
     Private ReadOnly timer As New Timer With {.Interval = 100}
     Private ReadOnly respond As Func(Of String, String)
+    Private ReadOnly other As Action(Of Form)
     Private ReadOnly handled As New HashSet(Of Form)
 
-    Public Sub New(Optional ByVal respond As Func(Of String, String) = Nothing)
+    ''' <summary>other is given each other window of the program that opens (a dialog of its own).</summary>
+    Public Sub New(Optional ByVal respond As Func(Of String, String) = Nothing, Optional ByVal other As Action(Of Form) = Nothing)
         Me.respond = If(respond, Function(s) Nothing)
+        Me.other = other
         AddHandler timer.Tick, AddressOf Tick
         timer.Start()
     End Sub
@@ -40,11 +43,14 @@ Friend Class Dialogs
                     names.First().Text = answer
                     Click(f, "Open", "Save")
                 End If
+            ElseIf kind <> "frmMain" AndAlso other IsNot Nothing Then
+                handled.Add(f)
+                other(f)
             End If
         Next
     End Sub
 
-    Private Shared Sub Click(ByVal f As Form, ByVal ParamArray names() As String)
+    Public Shared Sub Click(ByVal f As Form, ByVal ParamArray names() As String)
         For Each name As String In names
             Dim b As Button = f.Controls.OfType(Of Button)().FirstOrDefault(Function(x) x.Text = name)
             If b IsNot Nothing Then b.PerformClick() : Return
@@ -57,15 +63,25 @@ Friend Class Dialogs
     End Sub
 End Class
 
+''' <summary>Each test class closes the program's windows after each test.</summary>
+Public MustInherit Class UiTest
+    Implements IDisposable
+    Public Sub Dispose() Implements IDisposable.Dispose
+        CloseAll()
+    End Sub
+End Class
+
 ''' <summary>A fresh working folder holding data.mdb made from the schema and the sample data.</summary>
 Friend Module Work
     Public ReadOnly Here As String = AppDomain.CurrentDomain.BaseDirectory
 
     Public Function NewFolder(Optional ByVal withDatabase As Boolean = True) As String
+        CloseAll()
         Dim dir As String = Path.Combine(Path.GetTempPath(), "prio-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(dir)
         If withDatabase Then MakeDatabase(Path.Combine(dir, "data.mdb"))
         Environment.CurrentDirectory = dir
+        Browser.Install()
         Return dir
     End Function
 
@@ -104,10 +120,58 @@ Friend Module Work
         Return main
     End Function
 
+    ''' <summary>Starts the program in a new folder, sets its options, clicks Prioritize... and returns the messages shown.</summary>
+    Public Function Prioritize(Optional ByVal setup As Action(Of Global.Prioritization.frmMain) = Nothing, Optional ByVal respond As Func(Of String, String) = Nothing) As List(Of String)
+        NewFolder()
+        Using d As New Dialogs(respond)
+            Dim main = ShowMain()
+            If setup IsNot Nothing Then setup(main)
+            main.btnRun.PerformClick()
+            Return d.Messages
+        End Using
+    End Function
+
+    ''' <summary>Rows of a query keyed by their first column.</summary>
+    Public Function Keyed(ByVal sql As String) As Dictionary(Of String, Object())
+        Return Query(sql).ToDictionary(Function(r) Convert.ToString(r(0)))
+    End Function
+
     Public Sub CloseAll()
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
             f.Close()
             f.Dispose()
         Next
     End Sub
+End Module
+
+''' <summary>A stand-in xdg-open on the tests' PATH: it notes what the program asks to open.</summary>
+Friend Module Browser
+    Public ReadOnly Log As String = Path.Combine(Path.GetTempPath(), "prio-xdg-open.log")
+
+    Private installed As Boolean
+
+    Public Sub Install()
+        If installed Then Return
+        installed = True
+        If File.Exists(Log) Then File.Delete(Log)
+        Dim bin As String = Path.Combine(Path.GetTempPath(), "prio-bin")
+        Directory.CreateDirectory(bin)
+        Dim script As String = Path.Combine(bin, "xdg-open")
+        File.WriteAllText(script, "#!/bin/sh" & vbLf & "echo ""$@"" >> '" & Log & "'" & vbLf)
+        Process.Start("chmod", "+x " & script).WaitForExit()
+        Environment.SetEnvironmentVariable("PATH", bin & ":" & Environment.GetEnvironmentVariable("PATH"))
+    End Sub
+
+    ''' <summary>What was opened since the last call, waiting briefly for the launcher.</summary>
+    Public Function Opened() As String
+        For i As Integer = 1 To 50
+            If File.Exists(Log) Then Exit For
+            Threading.Thread.Sleep(100)
+        Next
+        If Not File.Exists(Log) Then Return ""
+        Threading.Thread.Sleep(100)
+        Dim text As String = File.ReadAllText(Log)
+        File.Delete(Log)
+        Return text
+    End Function
 End Module

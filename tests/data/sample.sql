@@ -1,3 +1,62 @@
 -- Made-up sample data for tests and tries; load it after the schema:
 -- sqlite3 data.mdb < src/schema.sql && sqlite3 data.mdb < tests/data/sample.sql
 INSERT INTO lastPURyear VALUES (2014);
+
+-- PUR 2012-2014: the same uses each year, plus one more use of 103 in 2013.
+CREATE TABLE pPUR2014 (chem_code INTEGER, site_code INTEGER, prodno INTEGER, county_cd TEXT, month1 INTEGER, totlbs DOUBLE, mtrs TEXT);
+INSERT INTO pPUR2014 VALUES
+ (101, 29143, 1001, '10', 4, 1200, 'M15S20E01'), (101, 29143, 1001, '54', 5, 800, 'M15S20E02'),
+ (101, 29143, 1002, '10', 6, 1000, 'M15S20E01'), (102, 29143, 1003, '54', 4, 1500, 'M15S20E02'),
+ (103, 2006, 1004, '10', 7, 600, 'M15S20E03'), (104, 29143, 1005, '10', 4, 300, 'M15S20E01'),
+ (105, 29143, 1006, '54', 8, 150, 'M15S20E02'), (106, 29143, 1007, '10', 4, 60, 'M15S20E03'),
+ (107, 29143, 1008, '10', 5, 900, 'M15S20E01'), (108, 29143, 1012, '10', 4, 5000, 'M15S20E01'),
+ (109, 10, 1009, '10', 6, 800, 'M15S20E01'), (110, 29143, 1010, '54', 4, 30, 'M15S20E02'),
+ (111, 40, 1011, '10', 4, 120, 'M15S20E03');
+CREATE TABLE pPUR2013 AS SELECT * FROM pPUR2014;
+INSERT INTO pPUR2013 VALUES (103, 2006, 1004, '54', 9, 300, 'M15S20E02');
+CREATE TABLE pPUR2012 AS SELECT * FROM pPUR2014;
+
+INSERT INTO lumping VALUES (107, 101);
+INSERT INTO lumping_or VALUES (112, 102);
+INSERT INTO screening VALUES (108);
+INSERT INTO Chemical_local VALUES (101, 'ALPHAZINE'), (102, 'BETATHION'), (103, 'GAMMACARB'),
+ (104, 'DELTAFOS'), (105, 'EPSILURON'), (106, 'ZETAMIDE'), (107, 'ALPHAZINE SALT'),
+ (108, 'ETA OIL'), (109, 'THETRIN'), (110, 'IOTANIL'), (111, 'KAPPACLOR');
+
+INSERT INTO PUR_PPDB_IDmap (CHEM_CODE, PPDBID, PPDBNAME, BMA, BMAflag, BMC, BMCflag, PPDBBEA, PPDBBEC, BMDWS, BMAH, BMCH) VALUES
+ (101, 1, 'alphazine', 1.0, NULL, 0.2, NULL, -1, -1, 3.0, -1, -1),
+ (102, 2, 'betathion', 0.01, '<', 0.005, '*', -1, -1, -1, -1, -1),
+ (103, 3, 'gammacarb', 100, NULL, 40, NULL, -1, -1, -1, 20, 8),
+ (104, 4, 'deltafos', -1, NULL, -1, NULL, 10, 2, -1, -1, -1),
+ (105, 5, 'epsiluron', 0.5, NULL, -1, NULL, -1, -1, -1, -1, -1),
+ (106, 6, 'zetamide', 5000, NULL, 900, NULL, -1, -1, -1, -1, -1),
+ (109, 9, 'thetrin', 0.1, NULL, 0.05, NULL, -1, -1, -1, -1, -1),
+ (110, 10, 'iotanil', -1, NULL, -1, NULL, -1, -1, -1, -1, -1),
+ (111, 11, 'kappaclor', 2.0, NULL, 1.0, NULL, -1, -1, 0.5, -1, -1),
+ (NULL, 9001, 'alphazine-desethyl', 0.5, NULL, -1, NULL, -1, -1, -1, -1, -1),
+ (NULL, 9002, 'alphazine-hydroxy', 50, NULL, -1, NULL, -1, -1, -1, -1, -1),
+ (NULL, 9003, 'tiny benchmark', 0.0000001, NULL, -1, NULL, -1, -1, -1, -1, -1),
+ (NULL, 9004, 'huge benchmark', 200000, NULL, -1, NULL, -1, -1, -1, -1, -1);
+
+-- Phase-2 screens: 101, 104 and 110 pass; 102 is water-applied; the others are screened out.
+INSERT INTO PPDBsimple VALUES
+ (101, 1, 'alphazine', 60, 0, 0, 0, 0, 0, 0, 0, 0, 0, 2, 9001, 9002, NULL, NULL, NULL),
+ (102, 2, 'betathion', 5, 0, 0, 0, 0, -1, 0, 0, 0, 0, 0, NULL, NULL, NULL, NULL, NULL),
+ (103, 3, 'gammacarb', 20, -1, -1, 0, 0, 0, 0, 0, 0, 0, 0, NULL, NULL, NULL, NULL, NULL),
+ (104, 4, 'deltafos', 10, 0, 0, -1, 0, 0, 0, 0, 0, 0, 0, NULL, NULL, NULL, NULL, NULL),
+ (105, 5, 'epsiluron', 30, 0, 0, 0, -1, 0, 0, 0, -1, 0, 0, NULL, NULL, NULL, NULL, NULL),
+ (106, 6, 'zetamide', 15, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, NULL, NULL, NULL, NULL, NULL),
+ (109, 9, 'thetrin', 8, 0, 0, -1, 0, 0, 0, -1, 0, 0, 0, NULL, NULL, NULL, NULL, NULL),
+ (111, 11, 'kappaclor', 12, 0, 0, 0, 0, -1, 0, 0, 0, 0, 0, NULL, NULL, NULL, NULL, NULL),
+ (NULL, 9001, 'alphazine-desethyl', 40, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, NULL, NULL, NULL, NULL, NULL),
+ (NULL, 9002, 'alphazine-hydroxy', 40, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, NULL, NULL, NULL, NULL, NULL);
+
+INSERT INTO prod_apmd_lrsk2 VALUES (1001, 0, 0, 0), (1002, 0, -1, 0), (1003, -1, 0, 0), (1004, 0, 0, 0),
+ (1005, 0, 0, 0), (1006, 0, 0, 0), (1007, 0, -1, 0), (1008, 0, 0, -1), (1009, 0, 0, 0), (1010, 0, 0, 0),
+ (1011, 0, 0, 0), (1012, 0, 0, 0);
+INSERT INTO prod_appl_method VALUES (1001, 'G'), (1003, 'W');
+
+-- Monitoring in Fresno (county 10): 101 found in three of five samples, above 1 ug/L in two.
+INSERT INTO SURFtmp VALUES (2014, 4, '10', '10_5', 101, 0), (2014, 5, '10', '10_5', 101, 0),
+ (2013, 4, '10', '10_5', 101, 0.2), (2013, 6, '10', '10_7', 101, 1.5), (2012, 4, '10', '10_7', 101, 3),
+ (2014, 4, '10', '10_7', 102, 0.004), (2014, 4, '54', '54_2', 102, 0.5), (2010, 4, '10', '10_5', 101, 9);
