@@ -283,7 +283,7 @@ Partial Public Class frmMain
                 lakeArr([nextnode]) = lakeArr([nextnode]) + lakeArr([Topnode]) * hUCtoHUC
                 ' Drainage area accumulates the same way as use, so the "acc" column is divided by
                 ' total upstream area rather than by the HUC's own area.
-                HUCArr1([nextnode]) = HUCArr1([nextnode]) + HUCArr([Topnode])
+                HUCArr1([nextnode]) = HUCArr1([nextnode]) + HUCArr1([Topnode])
             Next
             '================================================================
 

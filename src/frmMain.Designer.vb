@@ -9,7 +9,7 @@ Partial Class frmMain
     Public Version As Single
     Public totDrainArea As Single
     Public strAOI As String
-    Private totHUCs As Integer
+    Private totHUCs As Integer = 4415
     Private blnUseAdjust As Boolean
     Private components As System.ComponentModel.IContainer
 

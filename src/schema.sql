@@ -41,3 +41,19 @@ CREATE TABLE prod_appl_method (PRODNO INTEGER, applmeth_cd TEXT);
 
 -- Surface-water monitoring results for the site-specific analysis.
 CREATE TABLE SURFtmp (year1 INTEGER, month1 INTEGER, COUNTY_CD TEXT, SITE_CODE TEXT, CHEM_CODE INTEGER, CONC_PPB DOUBLE);
+
+-- The HUC12 network: each unit drains from FROM_NODE to TO_NODE (0 at an outlet); FLOWSEQ numbers
+-- the units so that every unit comes after all units that drain into it, and the units upstream
+-- of a unit come right before it. Areas in km2, travel times in hours, runoff in inches; FLOW and
+-- FLOWACC are read instead of runoff in the sub-HUC12 database.
+CREATE TABLE HUC12 (
+    HUC TEXT, HUCNAME TEXT, FROM_NODE INTEGER, TO_NODE INTEGER, FLOWSEQ INTEGER, TOHUC TEXT,
+    AREAkm2 DOUBLE, maxTravelHr DOUBLE, RUNOFFinch DOUBLE, RUNOFFaccinch DOUBLE,
+    FLOW DOUBLE, FLOWACC DOUBLE);
+-- The unit each PLSS section (MTRS) lies in, and the share of each county's population in a unit.
+CREATE TABLE SpatialData (MTRS TEXT, FROM_NODE INTEGER);
+CREATE TABLE SpatialData_Urban (county_cd INTEGER, FROM_NODE INTEGER, POPPCT DOUBLE);
+-- Predefined customized watersheds (the sites of the catchment list) by their sections, and the
+-- sections of the watershed in use.
+CREATE TABLE Catchments (Site TEXT, MTRS TEXT);
+CREATE TABLE fig_section (MTRS TEXT);

@@ -60,3 +60,32 @@ INSERT INTO prod_appl_method VALUES (1001, 'G'), (1003, 'W');
 INSERT INTO SURFtmp VALUES (2014, 4, '10', '10_5', 101, 0), (2014, 5, '10', '10_5', 101, 0),
  (2013, 4, '10', '10_5', 101, 0.2), (2013, 6, '10', '10_7', 101, 1.5), (2012, 4, '10', '10_7', 101, 3),
  (2014, 4, '10', '10_7', 102, 0.004), (2014, 4, '54', '54_2', 102, 0.5), (2010, 4, '10', '10_5', 101, 9);
+
+-- A HUC12 network of 4415 units in five basins of 883 (HUC4 1805 to 1809). Counting a basin's
+-- units from 0, units at even places are tributaries that drain into the next unit, units at odd
+-- places form the main stem (each drains into the unit two places on) and the last is the outlet.
+WITH RECURSIVE n(node) AS (SELECT 1 UNION ALL SELECT node + 1 FROM n WHERE node < 4415)
+INSERT INTO HUC12 (HUC, HUCNAME, FROM_NODE, TO_NODE, FLOWSEQ, AREAkm2, maxTravelHr, RUNOFFinch, RUNOFFaccinch, FLOW, FLOWACC)
+SELECT printf('18%02d00%02d%04d', 5 + (node - 1) / 883, 1 + ((node - 1) % 883) / 60, node), 'Unit ' || node, node,
+  CASE WHEN (node - 1) % 883 = 882 THEN 0
+       WHEN (node - 1) % 883 % 2 = 0 OR (node - 1) % 883 = 881 THEN node + 1
+       ELSE node + 2 END,
+  node, 50 + (node % 7) * 10, 5 + node % 5, 2 + node % 3, 20, 1 + node % 4, 100
+FROM n;
+-- The predefined sites' units, in the second basin (1806), which starts at node 884.
+UPDATE HUC12 SET HUC = '180600051509', HUCNAME = 'Middle Salt River' WHERE FROM_NODE = 1283;
+UPDATE HUC12 SET HUC = '180600051505' WHERE FROM_NODE = 1083;
+UPDATE HUC12 SET HUC = '180600051506' WHERE FROM_NODE = 1084;
+UPDATE HUC12 SET HUC = '180600080503' WHERE FROM_NODE = 1483;
+UPDATE HUC12 SET HUC = '180600020804' WHERE FROM_NODE = 984;
+UPDATE HUC12 SET HUC = '180600020805' WHERE FROM_NODE = 986;
+UPDATE HUC12 SET HUC = '180600150301' WHERE FROM_NODE = 1684;
+UPDATE HUC12 SET HUC = '180600150103' WHERE FROM_NODE = 1685;
+UPDATE HUC12 SET HUC = '180600060704' WHERE FROM_NODE = 1384;
+UPDATE HUC12 SET TOHUC = (SELECT d.HUC FROM HUC12 d WHERE d.FROM_NODE = HUC12.TO_NODE);
+
+-- Sections: E01 upstream of 180600051505 and 180600051509, E02 in 180600051509, E03 in another basin.
+INSERT INTO SpatialData VALUES ('M15S20E01', 886), ('M15S20E02', 1283), ('M15S20E03', 500);
+INSERT INTO SpatialData_Urban VALUES (10, 1000, 0.6), (10, 2000, 0.4);
+INSERT INTO Catchments VALUES ('Orestimba Creek at River Road (11274538)', 'M15S20E01'),
+ ('Orestimba Creek at River Road (11274538)', 'M15S20E03'), ('Alisal Slough @ Hartnell Rd (27_70)', 'M15S20E02');
