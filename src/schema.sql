@@ -57,3 +57,10 @@ CREATE TABLE SpatialData_Urban (county_cd INTEGER, FROM_NODE INTEGER, POPPCT DOU
 -- sections of the watershed in use.
 CREATE TABLE Catchments (Site TEXT, MTRS TEXT);
 CREATE TABLE fig_section (MTRS TEXT);
+
+-- Pesticide use reports and product ingredients (percent), as the PUR server's tables: Download
+-- builds pPURyyyy from them.
+CREATE TABLE PUR (year INTEGER, prodno INTEGER, county_cd TEXT, applic_dt DATETIME, lbs_prd_used DOUBLE,
+    base_ln_mer TEXT, township TEXT, tship_dir TEXT, range TEXT, range_dir TEXT, section TEXT,
+    site_code INTEGER, unit_treated TEXT);
+CREATE TABLE PROD_CHEM (prodno INTEGER, chem_code INTEGER, prodchem_pct DOUBLE);

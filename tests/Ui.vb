@@ -31,13 +31,17 @@ Friend Class Dialogs
                 handled.Add(f)
                 Dim text As String = CStr(f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f))
                 Messages.Add(text)
-                Click(f, If(respond(text), "OK"), "Yes")
+                Click(f, If(respond(text), "OK"), "OK", "Yes")
             ElseIf kind = "DialogForm" Then
                 handled.Add(f)
                 Titles.Add(f.Text)
                 Dim answer As String = respond(f.Text)
+                Dim owner = f.GetType().GetField("owner", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f)
                 If answer Is Nothing Then
                     Click(f, "Cancel")
+                ElseIf TypeOf owner Is FolderBrowserDialog Then
+                    CType(owner, FolderBrowserDialog).SelectedPath = answer
+                    Click(f, "OK")
                 Else
                     Dim names = f.Controls.OfType(Of ComboBox)().Where(Function(c) c.DropDownStyle <> ComboBoxStyle.DropDownList)
                     names.First().Text = answer
