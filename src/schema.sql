@@ -45,11 +45,15 @@ CREATE TABLE SURFtmp (year1 INTEGER, month1 INTEGER, COUNTY_CD TEXT, SITE_CODE T
 -- The HUC12 network: each unit drains from FROM_NODE to TO_NODE (0 at an outlet); FLOWSEQ numbers
 -- the units so that every unit comes after all units that drain into it, and the units upstream
 -- of a unit come right before it. Areas in km2, travel times in hours, runoff in inches; FLOW and
--- FLOWACC are read instead of runoff in the sub-HUC12 database.
+-- FLOWACC are read instead of runoff in the sub-HUC12 database. For the AOI/POI tool: the unit's
+-- HUC8, TYPE 1 on a main stem, agricultural and urban land (percent of the area), and the ranks
+-- and irrelevant POIs it writes.
 CREATE TABLE HUC12 (
     HUC TEXT, HUCNAME TEXT, FROM_NODE INTEGER, TO_NODE INTEGER, FLOWSEQ INTEGER, TOHUC TEXT,
     AREAkm2 DOUBLE, maxTravelHr DOUBLE, RUNOFFinch DOUBLE, RUNOFFaccinch DOUBLE,
-    FLOW DOUBLE, FLOWACC DOUBLE);
+    FLOW DOUBLE, FLOWACC DOUBLE,
+    HUC8 INTEGER, TYPE INTEGER, pAg8182 DOUBLE, pUrban DOUBLE,
+    Ranktemp INTEGER, RankAcctemp INTEGER, CHEMCODE_IRR TEXT);
 -- The unit each PLSS section (MTRS) lies in, and the share of each county's population in a unit.
 CREATE TABLE SpatialData (MTRS TEXT, FROM_NODE INTEGER);
 CREATE TABLE SpatialData_Urban (county_cd INTEGER, FROM_NODE INTEGER, POPPCT DOUBLE);
@@ -64,3 +68,5 @@ CREATE TABLE PUR (year INTEGER, prodno INTEGER, county_cd TEXT, applic_dt DATETI
     base_ln_mer TEXT, township TEXT, tship_dir TEXT, range TEXT, range_dir TEXT, section TEXT,
     site_code INTEGER, unit_treated TEXT);
 CREATE TABLE PROD_CHEM (prodno INTEGER, chem_code INTEGER, prodchem_pct DOUBLE);
+-- The HUC8s, numbered (ID) in the order of their codes; the AOI/POI tool ranks them in Ranktemp.
+CREATE TABLE HUC8 (ID INTEGER, HUC8 INTEGER, HUC8Name TEXT, HUC4 INTEGER, Ranktemp INTEGER);

@@ -94,6 +94,9 @@ Namespace DAO
                     CreateTable(jet.IntoTable, result)
                 ElseIf jet.IntoFile IsNot Nothing Then
                     TextDriver.Write(jet.IntoFile, ReadQuery(jet.Sql, Query))
+                ElseIf jet.AppendTable IsNot Nothing Then
+                    Dim result As QueryResult = ReadQuery(jet.Sql, Query)
+                    InsertRows(jet.AppendTable, result.Rows, result.Names)
                 Else
                     Run(jet.Sql, Query)
                     Dim words() As String = Query.Trim().Split({" "c, vbTab, vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries)
@@ -186,14 +189,16 @@ Namespace DAO
             InsertRows(name, result.Rows)
         End Sub
 
-        Friend Sub InsertRows(ByVal name As String, ByVal rows As List(Of Object()))
+        ''' <summary>Adds rows to a table, by position or, given their names, into the columns of those names.</summary>
+        Friend Sub InsertRows(ByVal name As String, ByVal rows As List(Of Object()), Optional ByVal columns As List(Of String) = Nothing)
             If rows.Count = 0 Then Return
             Dim marks As New List(Of String)
             For i As Integer = 0 To rows(0).Length - 1
                 marks.Add("@p" & i)
             Next
+            Dim into As String = If(columns Is Nothing, "", " ([" & String.Join("],[", columns) & "])")
             Using tx As SqliteTransaction = Conn.BeginTransaction()
-                Using cmd As SqliteCommand = Command("INSERT INTO [" & name & "] VALUES (" & String.Join(",", marks) & ")", New Object(rows(0).Length - 1) {})
+                Using cmd As SqliteCommand = Command("INSERT INTO [" & name & "]" & into & " VALUES (" & String.Join(",", marks) & ")", New Object(rows(0).Length - 1) {})
                     For Each row As Object() In rows
                         For i As Integer = 0 To row.Length - 1
                             cmd.Parameters(i).Value = ToDb(row(i))
@@ -294,7 +299,7 @@ Namespace DAO
         Public Types As New List(Of DataTypeEnum)
         Public Rows As New List(Of Object())
 
-        ''' <summary>A column without a declared type takes the type of its values.</summary>
+        ''' <summary>A column without a declared type takes the type of its values; without values it stays untyped.</summary>
         Public Sub InferTypes()
             For i As Integer = 0 To Names.Count - 1
                 Dim t As DataTypeEnum = Database.TypeOfDeclared(Declared(i))
@@ -320,7 +325,6 @@ Namespace DAO
                             t = DataTypeEnum.dbText
                         End If
                     Next
-                    If t = 0 Then t = DataTypeEnum.dbDouble
                 End If
                 Types.Add(t)
             Next

@@ -4,12 +4,13 @@ Imports System.Data
 Imports System.Globalization
 Imports System.IO
 Imports System.Text
+Imports System.Text.RegularExpressions
 Imports Mono.Data.Sqlite
 
 Namespace DAO
     ''' <summary>
     ''' One Jet statement in SQLite's words: SELECT ... INTO (IntoTable, or IntoFile for the text
-    ''' driver), TOP n, DELETE *, &amp;, double-quoted text, / always dividing as a fraction, True and
+    ''' driver), INSERT INTO t SELECT (AppendTable: columns matched by name, as Jet does), TOP n, DELETE *, &amp;, double-quoted text, / always dividing as a fraction, True and
     ''' False as -1 and 0, Jet functions as jet_*, and [Text;...].[file#ext] sources as temporary tables.
     ''' </summary>
     Friend Class JetSql
@@ -20,6 +21,7 @@ Namespace DAO
         Public Sql As String
         Public IntoTable As String
         Public IntoFile As String
+        Public AppendTable As String
 
         Public Sub New(ByVal db As Database, ByVal jet As String)
             Me.db = db
@@ -123,6 +125,11 @@ Namespace DAO
             End While
             If limit IsNot Nothing Then sb.Append(" LIMIT " & limit)
             Sql = sb.ToString()
+            Dim append As Match = Regex.Match(Sql, "^\s*insert\s+into\s+\[?(?<table>\w+)\]?\s+(?<select>select\b.*)$", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
+            If append.Success Then
+                AppendTable = append.Groups("table").Value
+                Sql = append.Groups("select").Value
+            End If
         End Sub
 
         Private Shared Function ConnectValue(ByVal connect As String, ByVal key As String) As String

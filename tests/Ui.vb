@@ -15,7 +15,7 @@ Friend Class Dialogs
     Private ReadOnly other As Action(Of Form)
     Private ReadOnly handled As New HashSet(Of Form)
 
-    ''' <summary>other is given each other window of the program that opens (a dialog of its own).</summary>
+    ''' <summary>other is given each other window of the program that opens (a dialog of its own), from its message loop.</summary>
     Public Sub New(Optional ByVal respond As Func(Of String, String) = Nothing, Optional ByVal other As Action(Of Form) = Nothing)
         Me.respond = If(respond, Function(s) Nothing)
         Me.other = other
@@ -49,7 +49,7 @@ Friend Class Dialogs
                 End If
             ElseIf kind <> "frmMain" AndAlso other IsNot Nothing Then
                 handled.Add(f)
-                other(f)
+                f.BeginInvoke(other, f)
             End If
         Next
     End Sub
@@ -140,10 +140,15 @@ Friend Module Work
         Return Query(sql).ToDictionary(Function(r) Convert.ToString(r(0)))
     End Function
 
+    ''' <summary>Closes the open windows and drops the program's default form instances, hidden ones too.</summary>
     Public Sub CloseAll()
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
             f.Close()
             f.Dispose()
+        Next
+        Dim forms = Global.Prioritization.My.MyProject.Forms
+        For Each p In forms.GetType().GetProperties().Where(Function(x) GetType(Form).IsAssignableFrom(x.PropertyType))
+            p.SetValue(forms, Nothing)
         Next
     End Sub
 End Module
