@@ -69,7 +69,6 @@ Public Class RunTests
     <Fact>
     Public Sub HelpMenuOpensManualAndHomepage()
         NewFolder()
-        Browser.Opened()
         Using d As New Dialogs()
             Dim main = ShowMain()
             main.ViewHelpToolStripMenuItem.PerformClick()

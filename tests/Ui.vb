@@ -159,10 +159,11 @@ Friend Module Browser
 
     Private installed As Boolean
 
+    ''' <summary>Puts the stand-in on PATH once, and empties its log for the next test.</summary>
     Public Sub Install()
+        If File.Exists(Log) Then File.Delete(Log)
         If installed Then Return
         installed = True
-        If File.Exists(Log) Then File.Delete(Log)
         Dim bin As String = Path.Combine(Path.GetTempPath(), "prio-bin")
         Directory.CreateDirectory(bin)
         Dim script As String = Path.Combine(bin, "xdg-open")

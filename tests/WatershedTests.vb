@@ -45,7 +45,7 @@ Public Class WatershedTests
         Assert.Equal(hours, CDbl(Query("select maxTravelHr from fig where FROM_NODE=886")(0)(0)), 3)
         ' 101 has 2200 lb a year in E01 and 800 in E02 (unit 1283 itself), half-life 60 days.
         Assert.Equal(Math.Round(2200 * Math.Exp(-0.693 / 60 * hours / 24) + 800, 1), Use(101), 1)
-        Assert.Contains(Browser.Opened().Trim(), {Path.Combine(Environment.CurrentDirectory, "Prioritization.htm")})
+        Assert.Equal(Path.Combine(Environment.CurrentDirectory, "Prioritization.htm"), Browser.Opened().Trim())
     End Sub
 
     <Fact>
