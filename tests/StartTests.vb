@@ -1,6 +1,6 @@
 <Collection("UI")>
 Public Class StartTests
-    Implements IDisposable
+    Inherits UiTest
 
     <Fact>
     Public Sub StartFindsDatabaseAndFillsYears()
@@ -23,9 +23,5 @@ Public Class StartTests
             Assert.Equal({"Invalid database, please try again."}, d.Messages)
             Assert.True(main.IsDisposed OrElse Not main.Visible)
         End Using
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        CloseAll()
     End Sub
 End Class
