@@ -16,10 +16,8 @@ Namespace DAO
 
     Public Enum DataTypeEnum
         dbBoolean = 1
-        dbByte = 2
         dbInteger = 3
         dbLong = 4
-        dbCurrency = 5
         dbSingle = 6
         dbDouble = 7
         dbDate = 8
@@ -228,11 +226,9 @@ Namespace DAO
             Dim d As String = If(declared, "").ToUpperInvariant()
             If d = "" Then Return 0
             If d.Contains("BOOL") OrElse d = "BIT" OrElse d = "YESNO" Then Return DataTypeEnum.dbBoolean
-            If d.Contains("TINYINT") OrElse d = "BYTE" Then Return DataTypeEnum.dbByte
             If d.Contains("SMALLINT") OrElse d = "SHORT" Then Return DataTypeEnum.dbInteger
             If d.Contains("INT") OrElse d.Contains("LONG") OrElse d = "COUNTER" Then Return DataTypeEnum.dbLong
             If d.Contains("SINGLE") Then Return DataTypeEnum.dbSingle
-            If d.Contains("CURRENCY") OrElse d.Contains("MONEY") Then Return DataTypeEnum.dbCurrency
             If d.Contains("DOUBLE") OrElse d.Contains("REAL") OrElse d.Contains("FLOA") OrElse d.Contains("NUM") OrElse d.Contains("DEC") Then Return DataTypeEnum.dbDouble
             If d.Contains("DATE") OrElse d.Contains("TIME") Then Return DataTypeEnum.dbDate
             If d.Contains("MEMO") Then Return DataTypeEnum.dbMemo
@@ -243,11 +239,10 @@ Namespace DAO
         Friend Shared Function DeclaredOf(ByVal type As DataTypeEnum) As String
             Select Case type
                 Case DataTypeEnum.dbBoolean : Return "BOOLEAN"
-                Case DataTypeEnum.dbByte : Return "TINYINT"
                 Case DataTypeEnum.dbInteger : Return "SMALLINT"
                 Case DataTypeEnum.dbLong : Return "INTEGER"
                 Case DataTypeEnum.dbSingle : Return "SINGLE"
-                Case DataTypeEnum.dbDouble, DataTypeEnum.dbCurrency : Return "DOUBLE"
+                Case DataTypeEnum.dbDouble : Return "DOUBLE"
                 Case DataTypeEnum.dbDate : Return "DATETIME"
                 Case DataTypeEnum.dbMemo : Return "MEMO"
                 Case DataTypeEnum.dbGUID : Return "GUID"
@@ -263,11 +258,10 @@ Namespace DAO
                 Case DataTypeEnum.dbBoolean
                     If TypeOf raw Is String Then Return CBool(raw)
                     Return Convert.ToDouble(raw) <> 0
-                Case DataTypeEnum.dbByte : Return Convert.ToByte(raw)
                 Case DataTypeEnum.dbInteger : Return Convert.ToInt16(raw)
                 Case DataTypeEnum.dbLong : Return Convert.ToInt32(raw)
                 Case DataTypeEnum.dbSingle : Return Convert.ToSingle(raw)
-                Case DataTypeEnum.dbDouble, DataTypeEnum.dbCurrency : Return Convert.ToDouble(raw, CultureInfo.InvariantCulture)
+                Case DataTypeEnum.dbDouble : Return Convert.ToDouble(raw, CultureInfo.InvariantCulture)
                 Case DataTypeEnum.dbDate
                     If TypeOf raw Is Date Then Return raw
                     Return Date.Parse(CStr(raw), CultureInfo.InvariantCulture)

@@ -75,12 +75,6 @@ Namespace DAO
             End Get
         End Property
 
-        Public ReadOnly Property BOF As Boolean
-            Get
-                Return position < 0 OrElse rows.Count = 0
-            End Get
-        End Property
-
         Public ReadOnly Property RecordCount As Integer
             Get
                 Return rows.Count
@@ -304,7 +298,6 @@ Namespace DAO
         Friend Owner As TableDef
         Private _name As String
         Private _type As DataTypeEnum
-        Public Size As Integer
         Public AllowZeroLength As Boolean
         Public DefaultValue As Object
         Public Attributes As Integer

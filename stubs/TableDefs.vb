@@ -126,7 +126,6 @@ Namespace DAO
 
         Public Function CreateField(ByVal Name As String, ByVal Type As DataTypeEnum, Optional ByVal Size As Integer = 0) As Field
             Dim f As New Field(Name, Type)
-            f.Size = Size
             f.Owner = Me
             Return f
         End Function
