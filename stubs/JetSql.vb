@@ -14,7 +14,7 @@ Namespace DAO
     ''' False as -1 and 0, Jet functions as jet_*, and [Text;...].[file#ext] sources as temporary tables.
     ''' </summary>
     Friend Class JetSql
-        Private Shared ReadOnly Functions As String() = {"month", "year", "cdbl", "cint", "int", "exp", "round", "isnumeric", "left", "right"}
+        Private Shared ReadOnly Functions As String() = {"month", "year", "cdbl", "cint", "int", "round", "isnumeric", "left", "right"}
         Private Shared counter As Integer
         Private ReadOnly db As Database
         Private ReadOnly textTables As New List(Of String)
@@ -259,13 +259,13 @@ Namespace DAO
         End Sub
     End Module
 
-    ''' <summary>The Jet functions that the program's SQL calls, registered in SQLite as jet_*.</summary>
+    ''' <summary>The Jet functions that the program's SQL calls, registered in SQLite as jet_* (exp is SQLite's own).</summary>
     Friend Module JetFunctions
         Private registered As Boolean
 
         Public Sub Register()
             If registered Then Return
-            For Each t As Type In {GetType(JetMonth), GetType(JetYear), GetType(JetCDbl), GetType(JetCInt), GetType(JetInt), GetType(JetExp),
+            For Each t As Type In {GetType(JetMonth), GetType(JetYear), GetType(JetCDbl), GetType(JetCInt), GetType(JetInt),
                                    GetType(JetRound), GetType(JetIsNumeric), GetType(JetLeft), GetType(JetRight)}
                 SqliteFunction.RegisterFunction(t)
             Next
@@ -326,14 +326,6 @@ Namespace DAO
         Public Overrides Function Invoke(ByVal args() As Object) As Object
             Dim d As Object = AsDouble(args(0))
             Return If(d Is Nothing, Nothing, CObj(Math.Floor(CDbl(d))))
-        End Function
-    End Class
-
-    <SqliteFunction(Name:="jet_exp", Arguments:=1, FuncType:=FunctionType.Scalar)>
-    Friend Class JetExp : Inherits SqliteFunction
-        Public Overrides Function Invoke(ByVal args() As Object) As Object
-            Dim d As Object = AsDouble(args(0))
-            Return If(d Is Nothing, Nothing, CObj(Math.Exp(CDbl(d))))
         End Function
     End Class
 
