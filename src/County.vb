@@ -13,7 +13,7 @@ Public Class County
             End If
         Next
 
-        Me.Hide()
+        Me.Hide() : Me.Close()
 
         frmMain.receivecounty(clist)
     End Sub

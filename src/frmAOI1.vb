@@ -38,7 +38,7 @@ Public Class frmAOI1
 NextForm:
         ' Cleared before hiding so the next wizard page is not kept behind this form.
         TopMost = False '! disable ensure other forms can be activated
-        Hide()
+        Hide() : Close()
         'go to frmAOI2
         frmAOI2.pLoad()
     End Sub

@@ -141,7 +141,7 @@ Public Class frmAOI2
 
 SKIP_MODELRUN:
         Me.TopMost = False
-        Me.Hide()
+        Me.Hide() : Me.Close()
         frmAOI3.pLoad(arrPOIs)
 
     End Sub

@@ -26,7 +26,7 @@ Public Class frmAOI4
         End If
         ShowHUC12()
         frmAOI3.TopMost = False
-        frmAOI3.Hide()
+        frmAOI3.Hide() : frmAOI3.Close()
         frmAOI3.Panel1.Visible = False
         Me.TopMost = True
         Me.ShowDialog()

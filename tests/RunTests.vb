@@ -52,6 +52,7 @@ Public Class RunTests
             main.TabControl1.SelectedTab = main.TabPage2
             main.btnCounty.PerformClick()
             Assert.Equal("10,54", main.txtPURCounty.Text)
+            Assert.True(main.Enabled)
         End Using
     End Sub
 

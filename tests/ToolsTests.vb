@@ -84,16 +84,21 @@ Public Class ToolsTests
                                    page.btnExport.PerformClick()
                                    page.btnNext.PerformClick()
                                End Sub}}
-        Using d As New Dialogs(Answer(exported), Wizard(steps))
-            Dim main = ShowMain()
-            main.chkExcludeNoTOX.Checked = True
-            main.AOIPOIDeterminationToolStripMenuItem.PerformClick()
-            Assert.Equal(FormWindowState.Normal, main.WindowState)
-            Assert.Contains("Please select at least one POI!", d.Messages)
-            Assert.Contains("In total 3 POIs are selected. Continue for the next step?", d.Messages)
-            Assert.Contains("Please select at least one HUC8!", d.Messages)
-            Assert.Contains("In total 3 HUC8s are selected. Continue for the next step?", d.Messages)
-        End Using
+        Dim main = ShowMain()
+        main.chkExcludeNoTOX.Checked = True
+        ' The wizard runs twice in one session: each run gives the main window back enabled.
+        For run As Integer = 1 To 2
+            File.Delete(exported) ' else the save dialog asks before overwriting it
+            Using d As New Dialogs(Answer(exported), Wizard(steps))
+                main.AOIPOIDeterminationToolStripMenuItem.PerformClick()
+                Assert.Equal(FormWindowState.Normal, main.WindowState)
+                Assert.True(main.Enabled)
+                Assert.Contains("Please select at least one POI!", d.Messages)
+                Assert.Contains("In total 3 POIs are selected. Continue for the next step?", d.Messages)
+                Assert.Contains("Please select at least one HUC8!", d.Messages)
+                Assert.Contains("In total 3 HUC8s are selected. Continue for the next step?", d.Messages)
+            End Using
+        Next
         Assert.Equal({"101", "102", "104"}, pois)
         Assert.Equal(75, huc8s)
         Assert.Equal(4415, Query("select * from RQall").Count)
