@@ -95,7 +95,7 @@ Partial Public Class Form1
         Dim strTable As String
 
         ' A Nothing string compares equal to "", so this check also catches an empty box.
-        If txtYearPUR2Download.Text = Nothing Then
+        If txtYearPUR2Download.Text = Nothing OrElse Not IsNumeric(txtYearPUR2Download.Text) Then
             MsgBox("Please specify a year of PUR data for downloading.")
             Exit Sub
         End If

@@ -463,7 +463,7 @@ Partial Public Class Form1
             ' Metabolites are read up to the first blank ID, with at most four. Exit For at i = k
             ' gives MetN = k - 1. With all four present the loop ends at i = 5, so MetN = 4.
             For i = 1 To 4
-                If rsFate.Fields("Met" & i & " ID").Value = "" Then Exit For
+                If rsFate.Fields("Met" & i & " ID").Value Is DBNull.Value OrElse rsFate.Fields("Met" & i & " ID").Value = "" Then Exit For
                 rsPPDBsimple.Fields("MetID" & i).Value = rsFate.Fields("Met" & i & " ID").Value
                 rsPPDBsimple.Fields("MetName" & i).Value = rsFate.Fields("Metabolite " & i).Value
 
@@ -644,15 +644,15 @@ Partial Public Class Form1
 
         iKey = Math.Max(InStrRev(strVal, ">"), InStrRev(strVal, "<"))
         If iKey > 0 Then
-            strVal = CDbl(strVal.Substring(iKey, strVal.Length - iKey))
-            If IsNothing(strVal) Then
+            strVal = strVal.Substring(iKey, strVal.Length - iKey)
+            If IsNumeric(strVal) Then
                 Return CDbl(strVal)
             Else
                 Return NULLvalue
             End If
 
         End If
-        iKey = InStrRev(strVal, "/") : iKey = iKey > 0
+        iKey = InStrRev(strVal, "/")
         If iKey > 0 Then
             'x1/x2 = (x1+x2)/2
             a = strVal.Substring(0, iKey - 1)

@@ -464,12 +464,11 @@ Partial Public Class Form1
     End Sub
 
     Private Sub ImportPUR()
-        If txtYearPUR2Download.Text = Nothing Then
+        If txtYearPUR2Download.Text = Nothing OrElse Not IsNumeric(txtYearPUR2Download.Text) Then
             MsgBox("Please specify a year of PUR data for downloading.")
             Exit Sub
         Else
 
-            ' The text is converted to Integer implicitly, so non-numeric input throws here.
             Dim year As Integer = txtYearPUR2Download.Text
 
             Dim tblPUR As String = "pPUR" & year

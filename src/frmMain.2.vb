@@ -360,7 +360,7 @@ Partial Public Class frmMain
             ' At most four metabolites are copied, stopping at the first empty ID. With all four
             ' present, i ends at 5 and MetN is 4.
             Do
-                If rsFate.Fields("Met" & i & " ID").Value = "" Then
+                If rsFate.Fields("Met" & i & " ID").Value Is DBNull.Value OrElse rsFate.Fields("Met" & i & " ID").Value = "" Then
                     Exit Do
                 End If
                 rsNew.Fields("MetID" & i).Value = rsFate.Fields("Met" & i & " ID").Value
@@ -518,11 +518,12 @@ Partial Public Class frmMain
         If strValue = "Very rapid" Or strValue = "Rapid" Then Return 0
         If strValue = "Insoluble" Then Return 0
 
-        ' For text such as ">1000" or "<0.5", the number after the last > or < is used.
+        ' For text such as ">1000" or "<0.5", the number after the last > or < is used; other
+        ' text after the sign, such as "<0.5 mg/L", maps to NULLvalue.
         pos = Math.Max(InStrRev(strValue, ">"), InStrRev(strValue, "<"))
         If pos > 0 Then
-            strValue = CDbl(strValue.Substring(pos, strValue.Length - pos))
-            If Not IsNothing(strValue) Then
+            strValue = strValue.Substring(pos, strValue.Length - pos)
+            If IsNumeric(strValue) Then
                 Return CDbl(strValue)
             Else
                 Return NULLvalue

@@ -112,7 +112,8 @@ Partial Public Class frmMain
         If chkSiteCodes.Checked Then    'user provide the site-code(s)
             myArr = txtSiteCodes.Text.Split(",")
             For Each ArrItem In myArr
-                sitecode = CInt(ArrItem)
+                ' An empty or non-numeric entry counts as 0, which is out of range.
+                If IsNumeric(ArrItem) Then sitecode = CInt(ArrItem) Else sitecode = 0
                 ' Urban codes are 10, 30 and 40; agricultural codes are 150 to 40000 plus 40008.
                 ' Any other value rejects the whole list.
                 If sitecode = 10 Or sitecode = 30 Or sitecode = 40 Then        'urban
@@ -242,6 +243,8 @@ Partial Public Class frmMain
             ' exported.
             If usedataRs.EOF = True Then
                 MsgBox("pesticide with chem_code of " & iSite_Code & " is not find in the AGCAannual table!")
+                usedataRs.Close()
+                outRs.Close()
                 Exit Sub
             End If
             colname = "c" & iSite_Code
@@ -404,12 +407,15 @@ Partial Public Class frmMain
                 End If
             End If
             prodrs.Close()
-            ' chem_code is spliced in unquoted, so the criterion needs a numeric code.
+            ' chem_code is spliced in unquoted, so the criterion needs a numeric code. A chemical
+            ' without a row in TableName has nowhere to keep its flags.
             OutRs.FindFirst("CHEM_CODE=" & chem_code)
-            OutRs.Edit()
-            OutRs.Fields("APMD_WATR").Value = APMD_WATR
-            OutRs.Fields("APMD_LRSK").Value = APMD_LRSK_FINAL
-            OutRs.Update()
+            If Not OutRs.NoMatch Then
+                OutRs.Edit()
+                OutRs.Fields("APMD_WATR").Value = APMD_WATR
+                OutRs.Fields("APMD_LRSK").Value = APMD_LRSK_FINAL
+                OutRs.Update()
+            End If
 
             usetoxrs.MoveNext()
         End While
@@ -541,6 +547,11 @@ Partial Public Class frmMain
             strline = strline & "Chemical name: " & chemname & Chr(13)
 
             outrs.FindFirst("CHEM_CODE=" & chem_code)
+            ' A chemical without a row in TableName has no flags and is left out of usetox1.
+            If outrs.NoMatch Then
+                usetoxrs.MoveNext()
+                Continue While
+            End If
             APMD_WATR = outrs.Fields("APMD_WATR").Value
             APMD_LRSK = outrs.Fields("APMD_LRSK").Value
             MONISTATE = 0

@@ -22,6 +22,8 @@ Partial Public Class frmMain
         Dim DGarray1 As New ArrayList
         Dim APMD_LRSK1, APMD_WATR1 As Boolean
 
+        ' A chemical without a PPDBsimple row has no degradate information.
+        If rsPPDB.NoMatch Then Return False
         ' MetN is the number of MetID1..MetIDn fields to read. Zero returns False and writes
         ' nothing.
         TotalNumberofDG = rsPPDB.Fields("MetN").Value
@@ -56,9 +58,10 @@ Partial Public Class frmMain
                 DGPPDBNAME = rsPPDB.Fields("PPDBNAME").Value
 
                 rsEx.FindFirst("PPDBID=" + CStr(DGPPDBID))
+                ' A missing (no row, 0 or negative) or large (above 100) degradate benchmark drops
+                ' the degradate before any other test.
+                If rsEx.NoMatch Then Continue For
                 DGMinBM = rsEx.Fields("toxTemp").Value
-                ' A missing (0 or negative) or large (above 100) degradate benchmark drops the
-                ' degradate before any other test.
                 If DGMinBM <= 0 Or DGMinBM > 100 Then
                     Continue For
                 End If
@@ -342,6 +345,11 @@ Partial Public Class frmMain
             End If
             rsa.MoveNext()
         End While
+        ' The last product's flags are written here, as no next PRODNO comes.
+        rsw.Fields("F0").Value = blnF0
+        rsw.Fields("G0").Value = blnG0
+        rsw.Fields("Others").Value = blnOther
+        rsw.Update()
         rsa.Close()
         rsa = Nothing
         rsw.Close()
@@ -390,6 +398,9 @@ Partial Public Class frmMain
             End Select
             rsa.MoveNext()
         End While
+        ' The last product's flag is written before the second pass moves the recordset.
+        rsw.Fields("SITE_LRSK").Value = blnsite
+        rsw.Update()
         rsa.Close()
         rsa = Nothing
 
@@ -401,7 +412,8 @@ Partial Public Class frmMain
             Dim PRODNO As Int32 = rsapplmeth.Fields("PRODNO").Value
             Dim PRODID As String = rsapplmeth.Fields("APPLMETH_CD").Value
             If PRODNO = prod_nold Then
-                If Not blnsite Then
+                ' Only an O0 row settles both flags; after D0, F0 or Q0 an O0 row may still come.
+                If blnwater Then
                     rsapplmeth.MoveNext()
                     Continue While
                 End If
@@ -435,6 +447,17 @@ Partial Public Class frmMain
             End If
             rsapplmeth.MoveNext()
         End While
+        ' The last product is written here, as no next PRODNO comes.
+        rsw.FindFirst("PRODNO=" + CStr(prod_nold))
+        If rsw.NoMatch Then
+            rsw.AddNew()
+            rsw.Fields("PRODNO").Value = prod_nold
+        Else
+            rsw.Edit()
+        End If
+        rsw.Fields("APMD_LRSK").Value = blnsite
+        rsw.Fields("WATERAPP").Value = blnwater
+        rsw.Update()
         rsapplmeth.Close()
         rsapplmeth = Nothing
 
@@ -477,6 +500,8 @@ Partial Public Class frmMain
             End Select
             rsa.MoveNext()
         End While
+        rsw.Fields("APMD_LRSK").Value = blnsite
+        rsw.Update()
         rsa.Close()
         rsa = Nothing
         rsw.Close()
@@ -529,16 +554,18 @@ Partial Public Class frmMain
         myDatabase = myDBEngine.OpenDatabase(PathNameDatabase)
         ' Benchmarks and ranks are recomputed from the current radio and check box choices on
         ' every run.
-        PrepareToxData(myDatabase)
-        If obnMapping.Checked Then
-            Mapping(myDatabase, County_code, Site_code, blnReport, PMITableName)
-        Else
-            Phase2County(myDatabase, County_code, Site_code, blnReport)
-        End If
-
-        myDatabase.Close()
-        myDatabase = Nothing
-        btnRun.Enabled = True
+        Try
+            PrepareToxData(myDatabase)
+            If obnMapping.Checked Then
+                Mapping(myDatabase, County_code, Site_code, blnReport, PMITableName)
+            Else
+                Phase2County(myDatabase, County_code, Site_code, blnReport)
+            End If
+        Finally
+            myDatabase.Close()
+            myDatabase = Nothing
+            btnRun.Enabled = True
+        End Try
     End Sub
 
 

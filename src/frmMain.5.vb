@@ -444,12 +444,11 @@ Partial Public Class frmMain
 
     End Sub
     Private Sub ImportPUR()
-        If txtYearPUR2Download.Text = Nothing Then
+        If txtYearPUR2Download.Text = Nothing OrElse Not IsNumeric(txtYearPUR2Download.Text) Then
             MsgBox("Please specify a year of PUR data for downloading.")
             Exit Sub
         End If
-        ' Non-numeric text fails this conversion. The year needs at least 4 digits for the
-        ' Substring below.
+        ' The year needs at least 4 digits for the Substring below.
         Dim year As Integer = txtYearPUR2Download.Text
         Dim strLine As String, msgstr As String
         Dim Tablename As String = "pPUR" & year
@@ -468,12 +467,13 @@ Partial Public Class frmMain
             If MsgBox(msgstr, vbYesNo) = vbYes Then
                 dbase.Execute("drop table " & Tablename)
             Else
+                dbase.Close()
                 Exit Sub
             End If
         End If
         Dim strPath As String
         strPath = myOpenFolderDialog("Locate the folder with unzipped PUR data...")
-        If strPath = Nothing Then Exit Sub
+        If strPath = Nothing Then dbase.Close() : Exit Sub
         ' A trailing backslash is added so the file name can be joined directly.
         If strPath.Substring(strPath.Length - 1, 1) <> "\" Then strPath = strPath & "\"
         Dim strFiles() As String, strfile As String
@@ -482,6 +482,7 @@ Partial Public Class frmMain
             msgstr = "The located folder does not include valid data files of udc[year]_[county_code].txt." & vbCr &
                      "Please verify the directory path and the year for PUR data importing."
             MsgBox(msgstr, vbOKCancel)
+            dbase.Close()
             Exit Sub
         End If
 
@@ -608,7 +609,7 @@ MsgAbort1:
                     long_name = rs1.Fields("HUC").Value
                 End Try
                 value = rs1.Fields("c" & CHEM_CODE & "acc").Value
-                strline = "{""name"": """ & long_name & """, ""value"": " & value & "}"
+                strline = "{""name"": """ & long_name.Replace("\", "\\").Replace("""", "\""") & """, ""value"": " & value.ToString(Globalization.CultureInfo.InvariantCulture) & "}"
                 ' No comma after the last element, so the array stays valid JSON.
                 If i < totHUCs Then strline = strline & ","
                 sw.WriteLine(strline)

@@ -139,6 +139,9 @@ Partial Public Class frmMain
                 End If
             End If
         Loop
+        tblppdbsimple.Close()
+        tblppdb_map.Close()
+        dbase.Close()
     End Sub
 
     Private Sub ProjectHomepageToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ProjectHomepageToolStripMenuItem.Click
@@ -171,7 +174,7 @@ Partial Public Class frmMain
         msg = msg & vbCr & vbCr & "[Yes] to continue updating." & vbCr
         msg = msg & "[No] to exit without changes."
 
-        If MsgBox(msg, vbYesNo) = vbNo Then Exit Sub
+        If MsgBox(msg, vbYesNo) = vbNo Then dBase.Close() : Exit Sub
         ' SITE_CODE joins county and location with an underscore, e.g. county 10 and location 5
         ' give "10_5".
         msg = "select year(SAMP_DATE) as year1,month(SAMP_DATE) as month1,COUNTY_CD,COUNTY_CD&""_""&LOC_CD as SITE_CODE,"
@@ -189,6 +192,7 @@ Partial Public Class frmMain
         dBase.TableDefs("SURFtmp1").Name = "SURFtmp"
         msg = "SURF data was updated at " & ReturnDateCreated(dBase, "SURFtmp") & ". "
         msg = msg & "Since the built-in database has been changed, it's suggested to close and restart the model program."
+        dBase.Close()
         MsgBox(msg)
     End Sub
 
@@ -413,10 +417,9 @@ Partial Public Class frmMain
                 End If
                 strSQL = "select chem_code,prodno,sum(totlbs) as use into AGCAannual" & i
                 strSQL = strSQL & " from " & strPURtmp
-                ' strUse_Where is joined straight after "where", so the pattern must start with a
-                ' space. When both patterns are present they are joined with "or" and not
-                ' bracketed, so the county and month filters attach only to the urban half.
-                strSQL = strSQL & " where" & strUse_Where & strWhere_County & strMonths
+                ' The patterns are bracketed, so the county and month filters apply to both halves
+                ' of an "or".
+                strSQL = strSQL & " where (" & strUse_Where & ")" & strWhere_County & strMonths
                 strSQL = strSQL & " group by chem_code,prodno"
                 dbase.Execute(strSQL)
             End If

@@ -81,7 +81,7 @@ Partial Public Class frmMain
             If rst.Fields("benchmark").Value Is System.DBNull.Value Then
                 rst.Fields("benchmark").Value = 0
                 rst.Fields("toxscore").Value = 0
-                noToxList = noToxList + rst.Fields("chem_code").Value & ";"
+                noToxList = noToxList & rst.Fields("chem_code").Value & ";"
             End If
             rst.Update()
             rst.MoveNext()
@@ -90,7 +90,7 @@ Partial Public Class frmMain
         rst = Nothing
     End Sub
     Private Sub QueryPUR()
-        If Me.txtYearPUR2Download.Text = Nothing Then
+        If Me.txtYearPUR2Download.Text = Nothing OrElse Not IsNumeric(Me.txtYearPUR2Download.Text) Then
             MsgBox("Please specify a year of PUR data for downloading.")
             Exit Sub
         End If
@@ -122,6 +122,7 @@ Partial Public Class frmMain
                 ' dropped first. Answering No keeps the old table and stops.
                 dbNPIC.Execute("drop table " & QueryTB)
             Else
+                dbNPIC.Close()
                 Exit Sub
             End If
         End If

@@ -52,6 +52,8 @@ Public Class PurTests
         Assert.Equal(6, Query("select * from pPUR2015").Count)
         Assert.Equal({"Please specify a year of PUR data for downloading."}, Fetch(False, "", Nothing))
         Assert.Equal({"Please specify a year of PUR data for downloading."}, Fetch(True, "", Nothing))
+        Assert.Equal({"Please specify a year of PUR data for downloading."}, Fetch(False, "20l5", Nothing))
+        Assert.Equal({"Please specify a year of PUR data for downloading."}, Fetch(True, "20l5", Nothing))
     End Sub
 
     <Fact>

@@ -129,6 +129,13 @@ Public Class RunTests
         Assert.Equal(New Object() {101L, False, False}, flags("101"))
         Assert.Equal(New Object() {102L, True, False}, flags("102"))
         Assert.Equal(New Object() {106L, False, True}, flags("106"))
+        ' Without the exclusion, chemicals with no map row (and so no benchmark) stay in the run
+        ' and leave the other chemicals' flags and recommendations as they were.
+        Dim recom = Keyed("select chem_code, recom from usetox1")
+        Prioritize(Sub(m) Query("delete from PUR_PPDB_IDmap where CHEM_CODE in (105,106)"))
+        Dim after = Keyed("select CHEM_CODE, APMD_WATR, APMD_LRSK from PUR_PPDB_IDmap where CHEM_CODE is not null")
+        Assert.Equal(flags.Values.Where(Function(r) after.ContainsKey(CStr(r(0)))), after.Values)
+        Assert.Equal(recom.Values.Where(Function(r) CLng(r(0)) < 105 OrElse CLng(r(0)) > 106), Keyed("select chem_code, recom from usetox1").Values)
     End Sub
 
     <Fact>
@@ -158,12 +165,22 @@ Public Class RunTests
         Dim notes = File.ReadAllText("notes.txt")
         Assert.Contains("alphazine-desethyl (the lowest benchmark =0.5)", notes)
         Assert.DoesNotContain("alphazine-hydroxy", notes)
-        ' Quickly degrading parents compare with 100 instead of their own benchmark.
+        ' Quickly degrading parents compare with 100 instead of their own benchmark; a degradate
+        ' without a benchmark row is left out.
         Prioritize(Sub(m)
                        Query("update PPDBsimple set QuickDeg=-1 where CHEM_CODE=101")
+                       Query("delete from PUR_PPDB_IDmap where PPDBID=9001")
                        m.chkDegradateTox.Checked = True
                    End Sub)
         Assert.Contains("alphazine-hydroxy (the lowest benchmark =50)", File.ReadAllText("notes.txt"))
+        Assert.DoesNotContain("alphazine-desethyl", File.ReadAllText("notes.txt"))
+        ' IOTANIL has no PPDBsimple row, so no degradates, whatever row was read before it.
+        Prioritize(Sub(m)
+                       Query("update PPDBsimple set MetN=1, MetID1=9001 where CHEM_CODE=106")
+                       Query("update PPDBsimple set MetN=1, MetID1=9002, QuickDeg=-1 where PPDBID=9001")
+                       m.chkDegradateTox.Checked = True
+                   End Sub)
+        Assert.False(CBool(Keyed("select chem_code, deg from usetox1")("110")(1)))
     End Sub
 
     <Fact>
@@ -196,6 +213,14 @@ Public Class RunTests
         Prioritize(Sub(m) m.chkBypassScreen.Checked = True)
         Assert.Equal(5000.0, use()("108"))
         Prioritize(Sub(m)
+                       m.chkPURbyCounty.Checked = True
+                       m.txtPURCounty.Text = "10"
+                   End Sub)
+        Assert.Equal(3100.0, use()("101"))
+        Assert.False(use().ContainsKey("102"))
+        ' The county filter applies to agricultural and urban uses alike.
+        Prioritize(Sub(m)
+                       m.chkUrban.Checked = True
                        m.chkPURbyCounty.Checked = True
                        m.txtPURCounty.Text = "10"
                    End Sub)
@@ -236,6 +261,13 @@ Public Class RunTests
         Assert.DoesNotContain("recom", File.ReadAllLines("Scores.csv")(0))
         Prioritize(Sub(m) m.chkExcludeNoTOX.Checked = True)
         Assert.Empty(Query("select * from usetox1 where chem_code=110"))
+        ' A run that fails gives the Run button back.
+        Dim main As frmMain = Nothing
+        Assert.ThrowsAny(Of InvalidCastException)(Sub() Prioritize(Sub(m)
+                                                                       main = m
+                                                                       m.txtReportingNumber.Text = "ten"
+                                                                   End Sub))
+        Assert.True(main.btnRun.Enabled)
     End Sub
 
     <Fact>
@@ -253,6 +285,10 @@ Public Class RunTests
                                                               m.chkProbability4UseRanking.Checked = True
                                                               m.txtProbability4UseRanking.Text = "10,10,10,10,10"
                                                           End Sub},
+            {"User-specified site_code is out of valid range", Sub(m)
+                                                                 m.chkSiteCodes.Checked = True
+                                                                 m.txtSiteCodes.Text = "2006,10,"
+                                                             End Sub},
             {"Degradate prioritization is enabled", Sub(m)
                                                       m.chkDegradateTox.Checked = True
                                                       m.chkFinalList.Checked = True
