@@ -11,10 +11,16 @@ Public Class PURQuery
     ''' txtSQL is not used on this path.
     ''' </summary>
     Sub QueryADONET()
-        Dim myConnection As New OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;data source=D:\1.accdb")
+        ' An .accdb file needs the ACE provider; Jet 4.0 opens only .mdb files.
+        Dim myConnection As New OleDb.OleDbConnection("Provider=Microsoft.ACE.OLEDB.12.0;data source=D:\1.accdb")
         myConnection.Open()
+        ' SELECT ... INTO cannot create a table that already exists, so an earlier temp is dropped.
+        If myConnection.GetSchema("Tables", {Nothing, Nothing, "temp", Nothing}).Rows.Count > 0 Then
+            Call New OleDb.OleDbCommand("DROP TABLE temp", myConnection).ExecuteNonQuery()
+        End If
         Dim myCommand As New OleDb.OleDbCommand("SELECT top 10 * INTO temp from PUR", myConnection)
         myCommand.ExecuteNonQuery()
+        myConnection.Close()
     End Sub
 
     Sub QueryPUR()
@@ -38,6 +44,7 @@ Public Class PURQuery
                 strSQL = "The file [temp.xls] is being used by another person or program. "
                 strSQL = strSQL & "Close any programs that might be using the file and try again."
                 MsgBox(strSQL)
+                testdbase.Close()
                 Exit Sub
             End Try
 

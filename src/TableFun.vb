@@ -72,7 +72,8 @@ Module TableFun
                 rsMDB.MoveNext()
             Next
         End If
-        For i = 1 To numrows
+        ' Only the rows from startrow on are read; the rest of the array stays 0.
+        For i = 1 To numrows - startrow + 1
             ' Null becomes -99, so a stored -99 cannot be told apart from a missing value.
             If rsMDB.Fields(FieldName).Value Is System.DBNull.Value Then
                 Value(i) = -99
@@ -104,7 +105,7 @@ Module TableFun
                 ' 1 is dbUpdateRegular: the change is written at once rather than batched.
                 rs1.Update(1, False)
             End If
-            rs2.MoveFirst()
+            If Not rs2.EOF Then rs2.MoveFirst()
             rs1.MoveNext()
         Loop
         rs1.Close()
@@ -127,7 +128,7 @@ Module TableFun
             If Not rs2.NoMatch Then
                 rs1.Delete()
             End If
-            rs2.MoveFirst()
+            If Not rs2.EOF Then rs2.MoveFirst()
             ' After Delete there is no current record until the cursor moves; MoveNext goes on to
             ' the next one.
             rs1.MoveNext()
@@ -158,13 +159,13 @@ Module TableFun
 #Region "DAO"
     ''' <summary>
     ''' strSQL is a criterion for FindFirst, not a full statement; without it, the value comes from
-    ''' the first record.
+    ''' the first record. A criterion that matches no record returns Nothing.
     ''' </summary>
     Public Function myGetMDBValue(ByVal dbase As DAO.Database, ByVal TableName As String, ByVal FieldName As String, _
                     Optional ByVal strSQL As String = Nothing) As Object
         Dim rs As DAO.Recordset = dbase.OpenRecordset(TableName, RecordsetTypeEnum.dbOpenDynaset)
         If strSQL IsNot Nothing Then rs.FindFirst(strSQL)
-        myGetMDBValue = rs.Fields(FieldName).Value
+        If strSQL Is Nothing OrElse Not rs.NoMatch Then myGetMDBValue = rs.Fields(FieldName).Value
         rs.Close()
         rs = Nothing
     End Function

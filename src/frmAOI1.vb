@@ -1,9 +1,6 @@
 Imports DAO
 Public Class frmAOI1
     Public Sub pLoad()
-        ' usetox1 is dropped here, so HavePreviousRun only reports true if that table is recreated
-        ' after this call.
-        CleanDBAOI()
         TopMost = True
         ShowDialog()
     End Sub
@@ -31,6 +28,8 @@ Public Class frmAOI1
         Panel1.Visible = True
         ' Forces the wait panel to paint before RunSWMP blocks the UI thread.
         Refresh()
+        ' The previous results are dropped only when the model re-runs.
+        CleanDBAOI()
         'Run SWMP (AOI)
         RunSWMP()
         'deactivate progress bar

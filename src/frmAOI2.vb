@@ -73,7 +73,8 @@ Public Class frmAOI2
             Dim cntPOI As Integer = .Rows.Count
             If cntPOI = 0 Then Exit Sub
             For i = 0 To cntPOI - 1
-                If .Rows(i).Cells(0).Value = -1 Then
+                ' Cells hold "True" or "False" as loaded, and -1 or 0 once set by these buttons.
+                If CBool(.Rows(i).Cells(0).Value) Then
                     .Rows(i).Cells(0).Value = 0
                 Else
                     .Rows(i).Cells(0).Value = -1
@@ -89,8 +90,10 @@ Public Class frmAOI2
 
         ' A previous run counts only when both RQ and RQall exist.
         If IsTableExist(db, "RQ") = False Then
+            db.Close()
             Return False
         ElseIf IsTableExist(db, "RQall") = False Then
+            db.Close()
             Return False
         Else
             db.Close()

@@ -182,6 +182,9 @@ Public Class frmAOI3
         If txtUserHUC8.Text <> Nothing Then
             strIn = txtUserHUC8.Text.Split(",")
             For Each item In strIn
+                ' Blanks around a code are dropped, and an empty entry adds nothing.
+                item = item.Trim()
+                If item = "" Then Continue For
                 For i = 0 To k - 1
                     ' When nothing matches, the loop ends with i = k, so only new codes are
                     ' appended and duplicates of ticked rows are skipped.

@@ -45,6 +45,8 @@ Partial Public Class frmMain
         ' with given dbase, tablename used in use ranking, field name for data to be ranked and receive use rank index, rank upper bounds
         ' find the bounds
         Dim UseValue() As Double = TableFun.FILLbyMDB(dbase, TableName, DataFieldName, 1, Nothing)
+        ' An empty table (no use in the domain) has nothing to rank.
+        If UseValue Is Nothing Then Exit Sub
         ' to organize the lookup table for the value to use_pattern_rank
         Dim iValue As Integer
         ' Cut values come from SysFun.percentile at p(1)..p(4), so p must be filled by Sys_Ini or

@@ -2,6 +2,10 @@ Public Class percentile
     Private Sub btnPercentileOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPercentileOK.Click
         Dim percentile(5) As Double
         Dim tsum As Double
+        If Not (IsNumeric(txtp1.Text) And IsNumeric(txtp2.Text) And IsNumeric(txtp3.Text) And IsNumeric(txtp4.Text) And IsNumeric(txtp5.Text)) Then
+            MsgBox("the percentages are not in an appropriate format.")
+            Exit Sub
+        End If
         percentile(1) = CDbl(txtp1.Text) / 100.0
         percentile(2) = CDbl(txtp2.Text) / 100.0
         percentile(3) = CDbl(txtp3.Text) / 100.0

@@ -58,12 +58,14 @@ Public Class ToolsTests
     Public Sub WizardEndsInTheAreasAndPesticidesOfInterest()
         Dim dir = NewFolder()
         Dim exported = Path.Combine(dir, "mine.csv")
-        Dim pois As String() = Nothing, huc8s As Integer = 0
+        Dim pois As String() = Nothing, huc8s As Integer = 0, inverted As Integer = -1
         Dim steps As New Dictionary(Of Type, Action(Of Form)) From {
             {GetType(frmAOI1), Sub(f) CType(f, frmAOI1).btnNext.PerformClick()},
             {GetType(frmAOI2), Sub(f)
                                    Dim page = CType(f, frmAOI2)
                                    pois = page.dgvPOI.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(1).Value)).ToArray()
+                                   page.btnInvertPOI.PerformClick() ' the three preselected rows as loaded
+                                   inverted = page.dgvPOI.Rows.Cast(Of DataGridViewRow).Count(Function(r) CBool(r.Cells(0).Value))
                                    page.btnNonePOI.PerformClick()
                                    page.btnNext.PerformClick()
                                    page.btnAllPOI.PerformClick()
@@ -72,11 +74,13 @@ Public Class ToolsTests
             {GetType(frmAOI3), Sub(f)
                                    Dim page = CType(f, frmAOI3)
                                    huc8s = page.dgvHUC8.Rows.Count
+                                   page.txtUserHUC8.Clear() ' the page keeps the first run's text
                                    page.btnNonePOI.PerformClick()
                                    page.btnNext.PerformClick()
                                    For i = 0 To 2
                                        page.dgvHUC8.Rows(i).Cells(0).Value = True
                                    Next
+                                   page.txtUserHUC8.Text = " " & CStr(page.dgvHUC8.Rows(0).Cells(1).Value) & ", ," ' nothing new
                                    page.btnNext.PerformClick()
                                End Sub},
             {GetType(frmAOI4), Sub(f)
@@ -97,9 +101,12 @@ Public Class ToolsTests
                 Assert.Contains("In total 3 POIs are selected. Continue for the next step?", d.Messages)
                 Assert.Contains("Please select at least one HUC8!", d.Messages)
                 Assert.Contains("In total 3 HUC8s are selected. Continue for the next step?", d.Messages)
+                ' The second run finds the first run's results and re-runs the model (Yes).
+                Assert.Equal(run = 2, d.Messages.Any(Function(m) m.StartsWith("Previous modeling results are found. Model re-run is only needed if you updated the study domain.")))
             End Using
         Next
         Assert.Equal({"101", "102", "104"}, pois)
+        Assert.Equal(0, inverted)
         Assert.Equal(75, huc8s)
         Assert.Equal(4415, Query("select * from RQall").Count)
         Assert.NotEmpty(Query("select * from HUC8 where Ranktemp > 0"))

@@ -58,6 +58,14 @@ Public Class WatershedTests
         Assert.Equal({1283L}, Query("select FROM_NODE from fig").Select(Function(r) CLng(r(0))))
         Assert.EndsWith("with estimated drainage area of 70 km2 (by HUC12)", Region())
         Assert.Equal(800.0, Use(101))
+        ' A traced unit that is not in the network drains nothing, so no use is found.
+        Assert.Equal({"No PUR data within the user-defiend domain (use pattern, PUR year/month, county, watershed, etc.)!"}, RunWatershed(Sub(m)
+                                                                                                                                                  m.obnWatershed.Checked = True
+                                                                                                                                                  m.obnManualSite.Checked = True
+                                                                                                                                                  m.txtHUC12.Text = "180699999999"
+                                                                                                                                                  m.chkMainstream.Checked = True
+                                                                                                                                              End Sub))
+        Assert.Empty(Query("select FROM_NODE from fig"))
         ' Without the travel-time adjustment the whole mainstem use counts.
         RunWatershed(Sub(m)
                          m.obnWatershed.Checked = True
