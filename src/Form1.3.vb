@@ -122,6 +122,7 @@ Partial Public Class Form1
                 ' the new download.
                 dbase.Execute("drop table " & strTable)
             Else
+                dbase.Close()
                 Exit Sub
             End If
         End If
@@ -163,6 +164,7 @@ Partial Public Class Form1
             If MsgBox(strMessage, vbYesNo) = vbYes Then
                 dbase.Execute("drop table " & strTable)
             Else
+                dbase.Close()
                 Exit Sub
             End If
         End If
@@ -241,8 +243,8 @@ Partial Public Class Form1
                 p(3) = CSng(arrValue(2)) / 100
                 p(4) = CSng(arrValue(1)) / 100
                 p(5) = CSng(arrValue(0)) / 100
-                ' The five percentages must add up to exactly 100.
-                If ((p(1) + p(2) + p(3) + p(4) + p(5)) <> 1) Then
+                ' The five percentages must add up to 100; the tolerance absorbs Single rounding.
+                If Math.Abs(p(1) + p(2) + p(3) + p(4) + p(5) - 1) > 0.0001 Then
                     MsgBox("Probabilities do not retrun to unit (100%).", MsgBoxStyle.Critical)
                     Sys_Ini = False
                     Exit Function
@@ -529,8 +531,8 @@ Partial Public Class Form1
                 strFlag = strFlag & x(i)
             End If
         Next
-        ' NaN marks input in which no digit or point was found.
-        If iNumericCount = 0 Then
+        ' NaN marks input in which no number was found.
+        If iNumericCount = 0 OrElse Not IsNumeric(str) Then
             CleanToxixityValue = Double.NaN
         Else
             CleanToxixityValue = CDbl(str)

@@ -92,7 +92,8 @@ Partial Public Class Form1
             siteCodesArray = txtSiteCodes.Text.Split(",")
 
             For Each aCode In siteCodesArray
-                aCode_Int = aCode
+                ' An empty or non-numeric entry counts as 0, which is out of range.
+                If IsNumeric(aCode) Then aCode_Int = aCode Else aCode_Int = 0
                 ' For example, "10,200,40008" gives the urban clause " site_code in (10)" and the
                 ' ag clause " site_code in (200,40008)".
                 If (aCode_Int = 10 Or aCode_Int = 30 Or aCode_Int = 40) Then 'check for urban sites
@@ -238,9 +239,9 @@ Partial Public Class Form1
 
                     strSQL = "select chem_code,prodno,sum(totlbs) as use into AGCAannual" & i
                     strSQL = strSQL & " from " & strYear
-                    ' No space follows "where", so each use pattern string must begin with a
-                    ' space.
-                    strSQL = strSQL & " where" & strPUR & strCOUNTY & strMonthPart
+                    ' The patterns are bracketed, so the county and month filters apply to both
+                    ' halves of an "or".
+                    strSQL = strSQL & " where (" & strPUR & ")" & strCOUNTY & strMonthPart
                     strSQL = strSQL & " group by chem_code,prodno"
                     dbase.Execute(strSQL)
                 End If
@@ -416,6 +417,8 @@ Partial Public Class Form1
 
             If rec.EOF Then
                 MsgBox("pesticide with chem_code of " & chem_code & " is not find in the AGCAannual table!")
+                rec.Close()
+                recRQ.Close()
                 Exit Sub
             End If
             sFieldName = "c" & chem_code
@@ -584,11 +587,14 @@ Partial Public Class Form1
             chemset.Close()
 
             fieldSet.FindFirst("CHEM_CODE=" & chem_code)
-            fieldSet.Edit()
+            ' A chemical without a row in the map table has nowhere to keep its flags.
+            If Not fieldSet.NoMatch Then
+                fieldSet.Edit()
 
-            fieldSet.Fields("APMD_WATR").Value = APMD_WATR
-            fieldSet.Fields("APMD_LRSK").Value = APMD_LRSK
-            fieldSet.Update()
+                fieldSet.Fields("APMD_WATR").Value = APMD_WATR
+                fieldSet.Fields("APMD_LRSK").Value = APMD_LRSK
+                fieldSet.Update()
+            End If
             ChemRecordset.MoveNext()
         End While
         ChemRecordset.Close()

@@ -100,10 +100,12 @@ Partial Public Class Form1
                 rsAC.Close()
             End If
             WriteToRSEx.FindFirst("CHEM_CODE=" & WriteCode)
-            WriteToRSEx.Edit()
-            WriteToRSEx.Fields("APMD_WATR").Value = Writerl
-            WriteToRSEx.Fields("APMD_LRSK").Value = WriteW
-            WriteToRSEx.Update(UpdateTypeEnum.dbUpdateRegular, False)
+            If Not WriteToRSEx.NoMatch Then
+                WriteToRSEx.Edit()
+                WriteToRSEx.Fields("APMD_WATR").Value = Writerl
+                WriteToRSEx.Fields("APMD_LRSK").Value = WriteW
+                WriteToRSEx.Update(UpdateTypeEnum.dbUpdateRegular, False)
+            End If
             rsEx.MoveNext()
         End While
         rsEx.Close()
@@ -159,6 +161,11 @@ Partial Public Class Form1
             sNote = sNote & "PUR Chem_code: " & MID & vbCr
             sNote = sNote & "Chemical name: " & chem & vbCr
             WriteToRSEx.FindFirst("CHEM_CODE=" & MID)
+            ' A chemical without a row in TableName has no flags and is left out of the report.
+            If WriteToRSEx.NoMatch Then
+                rsPUR.MoveNext()
+                Continue While
+            End If
             Writerl = WriteToRSEx.Fields("APMD_WATR").Value
             WriteW = WriteToRSEx.Fields("APMD_LRSK").Value
             ' MONISTATE is read only when toxscore is positive; otherwise it stays 0 and the fate
@@ -328,6 +335,8 @@ Partial Public Class Form1
         Dim toxF As Integer
         Dim toxD As Integer
         result1 = False
+        ' A chemical without a PPDBsimple row has no degradate information.
+        If rsPPDB.NoMatch Then Return False
         DegradateNumber = rsPPDB.Fields("MetN").Value
         If DegradateNumber = 0 Then
             Return False
@@ -355,8 +364,10 @@ Partial Public Class Form1
             End If
             chem = rsPPDB.Fields("PPDBNAME").Value
             rsEx.FindFirst("PPDBID=" & MetID)
+            ' Only degradates with a benchmark row and toxTemp above 0 and at most 100 are
+            ' considered.
+            If rsEx.NoMatch Then Continue For
             Dim MetRec As Single = rsEx.Fields("toxTemp").Value
-            ' Only degradates with toxTemp above 0 and at most 100 are considered.
             If MetRec <= 0 Or MetRec > 100 Then
                 Continue For
             End If

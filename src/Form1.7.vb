@@ -126,7 +126,7 @@ Partial Public Class Form1
                         Flag = BMAflag
                     ElseIf minval = BMC Then
                         Flag = BMCflag
-                    ElseIf minval = Math.Min(BEA, BEC) Then
+                    ElseIf minval = BEA Or minval = BEC Then
                         Flag = "P"
                     ElseIf minval = DWS Then
                         Flag = "D"
@@ -200,6 +200,7 @@ Partial Public Class Form1
                     rst.MoveNext()
                 End If
             End While
+            rst.Close()
 
             sqlCmd &= " in ("
             For i As Integer = 1 To iset
@@ -286,6 +287,7 @@ Partial Public Class Form1
                     rst.MoveNext()
                 End If
             End While
+            rst.Close()
 
             sqlCmd &= " in ("
             For i As Integer = 1 To iset
@@ -371,7 +373,10 @@ Partial Public Class Form1
         dbase.Execute("select * into fig from reach where " & sqlCmd)
 
         rst = dbase.OpenRecordset("select * from fig order by FLOWSEQ desc")
+        ' A dynaset counts only the rows visited, so MoveLast comes first.
+        rst.MoveLast()
         totNHUCs = rst.RecordCount
+        rst.MoveFirst()
         Dim NodalSequence(totNHUCs, 2) As Integer
         ReDim MaxTime(totNHUCs)
         totDrainArea = 0
@@ -487,12 +492,13 @@ Partial Public Class Form1
                 If ans = vbYes Then
                     dbase.Execute("drop table " & tblPUR)
                 Else
+                    dbase.Close()
                     GoTo quitpoint
                 End If
             End If
 
             Dim strFolder As String = SysFun.myOpenFolderDialog("Locate the folder with unzipped PUR data...")
-            If strFolder = Nothing Then Exit Sub
+            If strFolder = Nothing Then dbase.Close() : Exit Sub
             If strFolder.Substring(strFolder.Length - 1, 1) <> "\" Then strFolder &= "\"
 
             Dim strName As String = nfolder & "_27.txt"
@@ -501,6 +507,7 @@ Partial Public Class Form1
             If Not exists Then
                 strName = "The located folder does not include valid data files such as: " & strName & "Please verify the directory path and the year for PUR data importing."
                 MsgBox(strName, MsgBoxStyle.OkCancel)
+                dbase.Close()
                 Exit Sub
             Else
                 MsgBox("It takes up to 5 minutes for PUR query. " & vbCr & "Please wait to be notified when the process is done.")

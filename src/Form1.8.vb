@@ -80,6 +80,9 @@ forloop:
             rsOld.MoveNext()
 generatemw:
         End While
+        rsOld.Close()
+        rsNew.Close()
+        db.Close()
 
 
     End Sub

@@ -824,7 +824,6 @@ Partial Class Form1
         'txtCatchmentFilePathName
         '
         Me.txtCatchmentFilePathName.Location = New System.Drawing.Point(215, 49)
-        Me.txtCatchmentFilePathName.MaxLength = 12
         Me.txtCatchmentFilePathName.Name = "txtCatchmentFilePathName"
         Me.txtCatchmentFilePathName.Size = New System.Drawing.Size(251, 22)
         Me.txtCatchmentFilePathName.TabIndex = 19

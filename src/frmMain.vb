@@ -562,8 +562,8 @@ EndSysIni:
                 End If
             End If
         Next
-        ' With no digit or '.', NaN is returned.
-        If snum = 0 Then
+        ' With no number, such as only points, NaN is returned.
+        If snum = 0 OrElse Not IsNumeric(u) Then
             ' stop /for other non-numberic things
             Return Double.NaN
         Else
