@@ -1,5 +1,5 @@
 ' Stand-in for Microsoft Excel's COM interop (Microsoft.Office.Interop.Excel). Excel is a host
-' program and is not rebuilt here: this gives only the members Form1.3.vb calls.
+' program and is not rebuilt here: this gives only the members Form1.Report.vb calls.
 Namespace Microsoft.Office.Interop.Excel
     Public Class Application
         Public ReadOnly Property WorksheetFunction As New WorksheetFunction
