@@ -42,7 +42,7 @@ Partial Public Class Form1
                 rsNew.Edit()
                 rsNew.Fields("PPDBBEA").Value = BEA
                 rsNew.Fields("PPDBBEC").Value = BEC
-                rsNew.Update(1, False)
+                rsNew.Update(DAO.UpdateTypeEnum.dbUpdateRegular, False)
             End If
 
             currentMetCount = rsOld.Fields("MetN").Value
@@ -73,7 +73,7 @@ forloop:
                     rsNew.Fields("notes").Value = "degradate of " & currentName
                     rsNew.Fields("PPDBBEA").Value = BEA
                     rsNew.Fields("PPDBBEC").Value = BEC
-                    rsNew.Update(1, False)
+                    rsNew.Update(DAO.UpdateTypeEnum.dbUpdateRegular, False)
                 End If
             Next
 

@@ -319,87 +319,87 @@ Partial Public Class Form1
     End Function
 
     Private Function DegradateAnalysis(ByVal rsPPDB As DAO.Recordset, ByVal rsEx As DAO.Recordset, ByVal BM_P As Single, ByVal pWriter As StreamWriter, ByVal strINCL As String, ByVal APMD_LRSK As Boolean, ByVal APMD_WATR As Boolean) As Boolean
-        Dim DegradList As New ArrayList
-        Dim result As New ArrayList
-        Dim result1 As Boolean
-        Dim questions As String
-        Dim DegradateNumber As Integer
-        Dim matchMREC As Single
-        Dim bln_phase2 As Boolean
-        Dim blnPerfectMobile As Boolean
-        Dim MetID As Integer
-        Dim chem As String
+        Dim DGarray As New ArrayList
+        Dim DGarray1 As New ArrayList
+        Dim keepDEG As Boolean
+        Dim strResults As String
+        Dim TotalNumberofDG As Integer
+        Dim MinBM1 As Single
+        Dim cutoff_2 As Boolean
+        Dim cutoff_2B As Boolean
+        Dim DGPPDBID As Integer
+        Dim DGPPDBNAME As String
         Dim toxDFL As String
         Dim toxBEL As String
         Dim toxScore As Integer
         Dim toxF As Integer
         Dim toxD As Integer
-        result1 = False
+        keepDEG = False
         ' A chemical without a PPDBsimple row has no degradate information.
         If rsPPDB.NoMatch Then Return False
-        DegradateNumber = rsPPDB.Fields("MetN").Value
-        If DegradateNumber = 0 Then
+        TotalNumberofDG = rsPPDB.Fields("MetN").Value
+        If TotalNumberofDG = 0 Then
             Return False
         End If
-        Dim strBasedBM As String
+        Dim MetTime As String
         If rsPPDB.Fields("QuickDeg").Value = True Then
-            strBasedBM = "A"
+            MetTime = "A"
         Else
-            strBasedBM = "B"
+            MetTime = "B"
         End If
 
         ' Degradate IDs are collected before the loop below because each FindFirst there moves
         ' rsPPDB off the parent row. MetN gives how many MetID1..MetIDn fields are read.
-        For i As Integer = 1 To DegradateNumber
-            MetID = rsPPDB.Fields("MetID" & i).Value
-            DegradList.Add(MetID)
+        For i As Integer = 1 To TotalNumberofDG
+            DGPPDBID = rsPPDB.Fields("MetID" & i).Value
+            DGarray.Add(DGPPDBID)
         Next
-        questions = Nothing
-        questions = questions + strINCL & "The following degradates for this chemical may be included for monitoring:" & vbCr
+        strResults = Nothing
+        strResults = strResults + strINCL & "The following degradates for this chemical may be included for monitoring:" & vbCr
 
-        For Each MetID In DegradList
-            rsPPDB.FindFirst("PPDBID=" & MetID)
+        For Each DGPPDBID In DGarray
+            rsPPDB.FindFirst("PPDBID=" & DGPPDBID)
             If rsPPDB.NoMatch Then
                 Continue For
             End If
-            chem = rsPPDB.Fields("PPDBNAME").Value
-            rsEx.FindFirst("PPDBID=" & MetID)
+            DGPPDBNAME = rsPPDB.Fields("PPDBNAME").Value
+            rsEx.FindFirst("PPDBID=" & DGPPDBID)
             ' Only degradates with a benchmark row and toxTemp above 0 and at most 100 are
             ' considered.
             If rsEx.NoMatch Then Continue For
-            Dim MetRec As Single = rsEx.Fields("toxTemp").Value
-            If MetRec <= 0 Or MetRec > 100 Then
+            Dim DGMinBM As Single = rsEx.Fields("toxTemp").Value
+            If DGMinBM <= 0 Or DGMinBM > 100 Then
                 Continue For
             End If
-            result.Clear()
+            DGarray1.Clear()
             ' The degradate is screened with its own fate record but with the parent's
             ' application-method flags.
-            result = Phase2Decision(rsPPDB, APMD_LRSK, APMD_WATR)
-            bln_phase2 = result.Item(0)
-            blnPerfectMobile = result.Item(1)
-            If bln_phase2 And blnPerfectMobile Then
+            DGarray1 = Phase2Decision(rsPPDB, APMD_LRSK, APMD_WATR)
+            cutoff_2 = DGarray1.Item(0)
+            cutoff_2B = DGarray1.Item(1)
+            If cutoff_2 And cutoff_2B Then
                 Continue For
             End If
-            If strBasedBM = "A" Then
-                matchMREC = 100
-            ElseIf strBasedBM = "B" Then
-                matchMREC = BM_P
+            If MetTime = "A" Then
+                MinBM1 = 100
+            ElseIf MetTime = "B" Then
+                MinBM1 = BM_P
             Else
                 MsgBox("unknown input!")
             End If
             ' With QuickDeg the cutoff is 100; otherwise it is the parent's benchmark. Example: a
             ' parent benchmark of 5 lists a degradate at 2 but not one at 8. Under QuickDeg every
             ' accepted value except exactly 100 is listed.
-            If MetRec < matchMREC Then
-                questions = questions & chem & " (the lowest benchmark =" & MetRec & _
+            If DGMinBM < MinBM1 Then
+                strResults = strResults & DGPPDBNAME & " (the lowest benchmark =" & DGMinBM & _
                ")" & vbCr
-                result1 = True
+                keepDEG = True
             End If
         Next
-        If result1 Then
-            pWriter.WriteLine(questions)
+        If keepDEG Then
+            pWriter.WriteLine(strResults)
         End If
-        Return result1
+        Return keepDEG
     End Function
 
     ''' <summary>

@@ -334,12 +334,12 @@ Partial Public Class Form1
         'Write into
         Dim Solb As Boolean
         Dim i, iMetNum As Integer
-        Dim Henry, VP, LogP, Sol, HLW, HLWD, Aqphot, BEA, BEC As Double
-        Dim Aerobic, Fieldd, PerSoil, Hydrop As Double
+        Dim Henry, VP, LogP, Sol, HLWD, HLW, Aqphot, BEA, BEC As Double
+        Dim Aerobic, Fieldd, KOC, Hydrop As Double
 
-        Dim valueEC, valueEC2, valueFate, valueFate2 As Double
+        Dim ACTL_SOL, SUBL_SOL, ACTL_SIM, SIML_SOL As Double
         Dim metBEA, metBEC As Double
-        Dim PUR_CODE As Double, tmpPURName As Double
+        Dim ACTL_SED As Double, SUBL_SED As Double
 
         While Not rsFate.EOF
             PPDBID = rsFate.Fields("ID").Value
@@ -371,11 +371,11 @@ Partial Public Class Form1
                 VP = Math.Log10(VP / 133322.0#) 'convert to mmHG
             End If
 
-            HENRY = GetPROPvalue(rsFate, 25, -9999)
+            Henry = GetPROPvalue(rsFate, 25, -9999)
             ' Only positive values are logged, so a missing value stays -9999 and VOLT_WATR stays
             ' false.
-            If HENRY > 0 Then
-                HENRY = Math.Log10((HENRY))
+            If Henry > 0 Then
+                Henry = Math.Log10(Henry)
             End If
 
             Aerobic = GetPROPvalue(rsFate, 29, 9999)
@@ -389,39 +389,39 @@ Partial Public Class Form1
 
             ' Column 45 is used only when column 41 is missing (-1). The result is what gets
             ' stored as KOC.
-            PerSoil = GetPROPvalue(rsFate, 41, -1)
-            If PerSoil < 0 Then PerSoil = GetPROPvalue(rsFate, 45, -1)
+            KOC = GetPROPvalue(rsFate, 41, -1)
+            If KOC < 0 Then KOC = GetPROPvalue(rsFate, 45, -1)
 
             Aqphot = GetPROPvalue(rsFate, 50, 9999)
             Hydrop = GetPROPvalue(rsFate, 53, 9999)
-            HLW = GetPROPvalue(rsFate, 56, 9999)
-            HLWD = GetPROPvalue(rsFate, 58, 9999)
+            HLWD = GetPROPvalue(rsFate, 56, 9999)
+            HLW = GetPROPvalue(rsFate, 58, 9999)
 
 
             'get ecotoxicity parameters
             '1. compute BEA, BEC
-            valueEC = GetPROPvalue(rsEcotox, 17, -2) / 2.0#   'FishC
+            ACTL_SOL = GetPROPvalue(rsEcotox, 17, -2) / 2.0#   'FishC
             ' Each ecotox default of -2 is halved to -1, the value MinwithMissing skips, so a null
             ' toxicity field drops out of the minimum. The two fields read below default straight
             ' to -1 for the same reason.
-            valueEC2 = GetPROPvalue(rsEcotox, 20, -2) / 2.0# 'FishD
-            valueFate = GetPROPvalue(rsEcotox, 23, -2) / 2.0#  'InveC
-            valueFate2 = GetPROPvalue(rsEcotox, 26, -2) / 2.0#  'InveD
-            PUR_CODE = GetPROPvalue(rsEcotox, 35, -1)
-            tmpPURName = GetPROPvalue(rsEcotox, 38, -1) '=-1 if null
+            SUBL_SOL = GetPROPvalue(rsEcotox, 20, -2) / 2.0# 'FishD
+            ACTL_SIM = GetPROPvalue(rsEcotox, 23, -2) / 2.0#  'InveC
+            SIML_SOL = GetPROPvalue(rsEcotox, 26, -2) / 2.0#  'InveD
+            ACTL_SED = GetPROPvalue(rsEcotox, 35, -1)
+            SUBL_SED = GetPROPvalue(rsEcotox, 38, -1) '=-1 if null
 
             arrValues.Clear()
-            arrValues.Add(valueEC)
-            arrValues.Add(valueFate)
-            arrValues.Add(PUR_CODE)
+            arrValues.Add(ACTL_SOL)
+            arrValues.Add(ACTL_SIM)
+            arrValues.Add(ACTL_SED)
             ' The minimum is scaled by 1000. Math.Max then turns an all-missing result (-1 * 1000
             ' = -1000) back into -1. For example 0.8 halved to 0.4 gives BEA 400.
             BEA = Math.Max(MinwithMissing(arrValues, -1) * 1000.0#, -1)
 
             arrValues.Clear()
-            arrValues.Add(valueEC2)
-            arrValues.Add(valueFate2)
-            arrValues.Add(tmpPURName)
+            arrValues.Add(SUBL_SOL)
+            arrValues.Add(SIML_SOL)
+            arrValues.Add(SUBL_SED)
             BEC = Math.Max(MinwithMissing(arrValues, -1) * 1000.0#, -1)
 
             rsPPDBsimple.AddNew()
@@ -437,16 +437,16 @@ Partial Public Class Form1
             rsPPDBsimple.Fields("PPDBNAME").Value = PPDBNAME
 
             rsPPDBsimple.Fields("SOL").Value = Sol
-            rsPPDBsimple.Fields("KOC").Value = PerSoil
+            rsPPDBsimple.Fields("KOC").Value = KOC
             rsPPDBsimple.Fields("HYDRO").Value = Hydrop
 
             rsPPDBsimple.Fields("AERO").Value = Aerobic
             rsPPDBsimple.Fields("FD").Value = Fieldd
-            rsPPDBsimple.Fields("HLW").Value = HLWD
-            rsPPDBsimple.Fields("HLWD").Value = HLW
+            rsPPDBsimple.Fields("HLW").Value = HLW
+            rsPPDBsimple.Fields("HLWD").Value = HLWD
             rsPPDBsimple.Fields("AQPHOT").Value = Aqphot
             rsPPDBsimple.Fields("VP").Value = VP
-            rsPPDBsimple.Fields("HENRY").Value = HENRY
+            rsPPDBsimple.Fields("HENRY").Value = Henry
             rsPPDBsimple.Fields("logP").Value = LogP
             rsPPDBsimple.Fields("BEA").Value = BEA
             rsPPDBsimple.Fields("BEC").Value = BEC
@@ -454,7 +454,7 @@ Partial Public Class Form1
             Solb = False
             ' A missing half-life defaults to 9999, so it never marks a chemical as
             ' quick-degrading.
-            If (Hydrop < 5 Or Aerobic < 5 Or Aqphot < 1 Or HLWD < 1 Or HLW < 5) Then
+            If (Hydrop < 5 Or Aerobic < 5 Or Aqphot < 1 Or HLW < 1 Or HLWD < 5) Then
                 Solb = True
             End If
             rsPPDBsimple.Fields("QuickDeg").Value = Solb
@@ -471,9 +471,9 @@ Partial Public Class Form1
             rsPPDBsimple.Fields("MetN").Value = i - 1
 
             Solb = False 'Solution runoff
-            If PerSoil >= 100000 Then
+            If KOC >= 100000 Then
                 Solb = True
-            ElseIf PerSoil >= 1000 And Fieldd <= 1 Then
+            ElseIf KOC >= 1000 And Fieldd <= 1 Then
                 Solb = True
             ElseIf Sol > 0 AndAlso (Sol < 0.5 And Fieldd < 35) Then
                 Solb = True
@@ -486,14 +486,14 @@ Partial Public Class Form1
             ' above zero.
             If Fieldd <= 1 Then
                 Solb = True
-            ElseIf PerSoil > 0 Then
-                If Fieldd <= 2 And PerSoil <= 50 Then '463/2,900/80,
+            ElseIf KOC > 0 Then
+                If Fieldd <= 2 And KOC <= 50 Then '463/2,900/80,
                     Solb = True
-                ElseIf Fieldd <= 4 And PerSoil <= 900 And Sol >= 0.5 Then
+                ElseIf Fieldd <= 4 And KOC <= 900 And Sol >= 0.5 Then
                     Solb = True
-                ElseIf Fieldd <= 40 And PerSoil <= 500 And Sol >= 0.5 Then
+                ElseIf Fieldd <= 40 And KOC <= 500 And Sol >= 0.5 Then
                     Solb = True
-                ElseIf Fieldd <= 40 And PerSoil <= 900 And Sol >= 2 Then
+                ElseIf Fieldd <= 40 And KOC <= 900 And Sol >= 2 Then
                     Solb = True
                 End If
 
@@ -501,8 +501,8 @@ Partial Public Class Form1
             rsPPDBsimple.Fields("RUNF_SEDT").Value = Solb
 
             Solb = False 'Highly mobile
-            ' PerSoil > 0 excludes a missing KOC (-1).
-            If (PerSoil > 0 And PerSoil < 4000) Then Solb = True
+            ' A missing KOC is -1, so KOC > 0 leaves it out.
+            If (KOC > 0 And KOC < 4000) Then Solb = True
             rsPPDBsimple.Fields("MOBL_SOLB").Value = Solb
 
             Solb = False 'Leaching 
@@ -514,16 +514,16 @@ Partial Public Class Form1
             rsPPDBsimple.Fields("VOLT_SOIL").Value = Solb
 
             Solb = False 'Volatilization from water
-            If HENRY > 2 Then Solb = True
+            If Henry > 2 Then Solb = True
             rsPPDBsimple.Fields("VOLT_WATR").Value = Solb
 
             Solb = False 'persistent in soil
-            If Hydrop < 30 Or HLWD < 1 Then Solb = True
+            If Hydrop < 30 Or HLW < 1 Then Solb = True
             rsPPDBsimple.Fields("PERS_SOLB").Value = Solb
 
 
             Solb = False 'persistent in sediment
-            If HLW < 30 Then Solb = True
+            If HLWD < 30 Then Solb = True
             rsPPDBsimple.Fields("PERS_SEDT").Value = Solb
 
             rsPPDBsimple.Update()

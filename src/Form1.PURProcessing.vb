@@ -370,7 +370,7 @@ Partial Public Class Form1
         For Each strTemp2 In chem_codes
             chem_code = strTemp2
             Rchem_code = Rchem_code & chem_code & ","
-            sFieldName = "c" & CStr(chem_code)
+            sFieldName = "c" & chem_code
             FieldAdd = dbase.TableDefs("RQ")
             TableFun.myAddField(FieldAdd, sFieldName, DataTypeEnum.dbSingle, 0, False, False, Nothing)
 
@@ -472,7 +472,7 @@ Partial Public Class Form1
                 recRQ.Edit()
                 recRQ.Fields(sFieldName).Value = sngUse(j)
                 recRQ.Fields(sFieldName & "acc").Value = sngUseAcc(j)
-                recRQ.Update(1)
+                recRQ.Update(DAO.UpdateTypeEnum.dbUpdateRegular)
                 recRQ.MoveNext()
             End While
 

@@ -318,7 +318,7 @@ Partial Public Class Form1
             If yr < 1990 Then Exit For
             sTable = "pPUR" & yr
             strDate = TableFun.ReturnDateCreated(dbase, sTable)
-            strTmp = "Year" & CStr(yr) & " (" & strDate & ");  "
+            strTmp = "Year" & yr & " (" & strDate & ");  "
             pWriter.WriteLine(strTmp)
         Next
 

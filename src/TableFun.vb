@@ -102,8 +102,7 @@ Module TableFun
             If Not rs2.NoMatch Then
                 rs1.Edit()
                 rs1.Fields(FieldNameOld).Value = rs2.Fields(FieldNameNew).Value
-                ' 1 is dbUpdateRegular: the change is written at once rather than batched.
-                rs1.Update(1, False)
+                rs1.Update(DAO.UpdateTypeEnum.dbUpdateRegular, False)
             End If
             If Not rs2.EOF Then rs2.MoveFirst()
             rs1.MoveNext()

@@ -209,7 +209,7 @@ SKIP_MODELRUN:
             ' ind is indexed by the HUC8 table's ID field, so each ID must lie in 1..126 and match
             ' that HUC8's row position in HUC8temp sorted by HUC8.
             rs.Fields("Ranktemp").Value = ind(rs.Fields("ID").Value, 0)
-            rs.Update(1, False)
+            rs.Update(DAO.UpdateTypeEnum.dbUpdateRegular, False)
             rs.MoveNext()
         End While
         rs.Close()

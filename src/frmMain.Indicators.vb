@@ -150,17 +150,17 @@ Partial Public Class frmMain
     End Function
 
     Private Sub Mapping(ByVal dbase As DAO.Database, ByVal strUsePattern_AG As String, ByVal strUsePattern_UB As String, ByVal blnReport As Boolean, ByVal OutTableName As String)
-        Dim sSite_Code As String
-        Dim iSite_Code As Integer
+        Dim strChemCodes As String
+        Dim intChemCode As Integer
         Dim HUCid_FieldName, PURdate_FieldName As String
         Dim myArr() As String
         Dim ArrItem As String
-        Dim HUCArr() As Single
-        Dim HUCArr1() As Single
-        Dim lakeArr0() As Single, usetox0 As Single
-        Dim lakeArr() As Single, usetox As Single
+        Dim sngArea() As Single
+        Dim sngAreaAcc() As Single
+        Dim sngUse() As Single, toxic As Single
+        Dim sngUseAcc() As Single, usetox As Single
         Dim adjustArr(), adjustarr1() As Single
-        Dim t12Arr() As Single, tmpT12 As Single
+        Dim sngTravelTime() As Single, HLWD As Single
         Dim FlowArr() As Single, AccFlowArr() As Single
         Dim FromArr(,) As Integer, ToArr() As Integer
         Dim sitecodes, chem_code, colname, PURDateSQL As String
@@ -169,8 +169,8 @@ Partial Public Class frmMain
 
         ' txtChemCode holds a comma-separated list of chem codes. CInt throws on an empty or
         ' non-numeric item, such as one left by a trailing comma.
-        sSite_Code = txtChemCode.Text
-        myArr = sSite_Code.Split(",")
+        strChemCodes = txtChemCode.Text
+        myArr = strChemCodes.Split(",")
 
         'Create empty table "OutTable" columns: Node_code+"c"+chem_code
         If IsTableExist(dbase, OutTableName) Then
@@ -185,9 +185,9 @@ Partial Public Class frmMain
         Dim selstr As String
         selstr = " and chem_code in ("
         For Each chem_code In myArr
-            iSite_Code = CInt(chem_code)
-            selstr = selstr & iSite_Code & ","
-            colname = "c" & iSite_Code
+            intChemCode = CInt(chem_code)
+            selstr = selstr & intChemCode & ","
+            colname = "c" & intChemCode
             OutTableDef = dbase.TableDefs(OutTableName)
             myAddField(OutTableDef, colname, DAO.DataTypeEnum.dbSingle, 0, False, False, Nothing)
             'the next one to store the accumulative causing
@@ -205,7 +205,7 @@ Partial Public Class frmMain
         PURProcessing(dbase, strUsePattern_AG, strUsePattern_UB, selstr, 0)
 
         'variables to used to accumulative Causing
-        ReDim HUCArr(totHUCs), HUCArr1(totHUCs), lakeArr0(totHUCs), lakeArr(totHUCs), t12Arr(totHUCs), FlowArr(totHUCs), AccFlowArr(totHUCs)
+        ReDim sngArea(totHUCs), sngAreaAcc(totHUCs), sngUse(totHUCs), sngUseAcc(totHUCs), sngTravelTime(totHUCs), FlowArr(totHUCs), AccFlowArr(totHUCs)
         ReDim FromArr(totHUCs, 1)
         Dim radRs As Recordset
         radRs = dbase.OpenRecordset("HUC12", DAO.RecordsetTypeEnum.dbOpenDynaset)
@@ -219,9 +219,9 @@ Partial Public Class frmMain
             FromArr(tmp, 0) = Topnode
             nextnode = CInt(radRs.Fields("TO_NODE").Value)
             FromArr(tmp, 1) = nextnode
-            HUCArr(Topnode) = CSng(radRs.Fields("AREAkm2").Value)
-            HUCArr1(Topnode) = HUCArr(Topnode)
-            t12Arr(Topnode) = CSng(radRs.Fields("maxTravelHr").Value)
+            sngArea(Topnode) = CSng(radRs.Fields("AREAkm2").Value)
+            sngAreaAcc(Topnode) = sngArea(Topnode)
+            sngTravelTime(Topnode) = CSng(radRs.Fields("maxTravelHr").Value)
             If (chkHUC14.Checked) Then
                 FlowArr(Topnode) = CSng(radRs.Fields("FLOW").Value)
                 AccFlowArr(Topnode) = CSng(radRs.Fields("FLOWACC").Value)
@@ -236,37 +236,37 @@ Partial Public Class frmMain
 
         outRs = dbase.OpenRecordset(OutTableName, DAO.RecordsetTypeEnum.dbOpenDynaset)
         For Each chem_code In myArr
-            iSite_Code = CInt(chem_code)
+            intChemCode = CInt(chem_code)
             'get "use" from AGCA flat format file (annual base)
-            usedataRs = dbase.OpenRecordset("select * from AGCAannual where from_node>0 and chem_code=" & iSite_Code)
+            usedataRs = dbase.OpenRecordset("select * from AGCAannual where from_node>0 and chem_code=" & intChemCode)
             ' A missing code ends the whole run: later codes are not filled and no report is
             ' exported.
             If usedataRs.EOF = True Then
-                MsgBox("pesticide with chem_code of " & iSite_Code & " is not find in the AGCAannual table!")
+                MsgBox("pesticide with chem_code of " & intChemCode & " is not find in the AGCAannual table!")
                 usedataRs.Close()
                 outRs.Close()
                 Exit Sub
             End If
-            colname = "c" & iSite_Code
+            colname = "c" & intChemCode
             ' Benchmark divisor for both normalizations. A benchmark of 0 makes the Single results
             ' Infinity or NaN rather than raising an error.
-            usetox0 = myGetMDBValue(dbase, "PUR_PPDB_IDmap", "toxTemp", "CHEM_CODE=" & iSite_Code)      'in ug/L
-            tmpT12 = myGetMDBValue(dbase, "PPDBsimple", "HLWD", "CHEM_CODE=" & iSite_Code)      'in day
+            toxic = myGetMDBValue(dbase, "PUR_PPDB_IDmap", "toxTemp", "CHEM_CODE=" & intChemCode)      'in ug/L
+            HLWD = myGetMDBValue(dbase, "PPDBsimple", "HLWD", "CHEM_CODE=" & intChemCode)      'in day
 
             ' The arrays are shared across chemicals, so use and accumulated area are reset before
             ' each one.
             For Topnode = 1 To totHUCs
-                lakeArr0(Topnode) = 0
-                lakeArr(Topnode) = 0
-                HUCArr1(Topnode) = HUCArr(Topnode)
+                sngUse(Topnode) = 0
+                sngUseAcc(Topnode) = 0
+                sngAreaAcc(Topnode) = sngArea(Topnode)
             Next
 
             While Not usedataRs.EOF
                 Topnode = usedataRs.Fields("FROM_NODE").Value
                 ' Use is assigned, not added, so if AGCAannual holds several rows for one
                 ' FROM_NODE only the last one read counts.
-                lakeArr0(Topnode) = usedataRs.Fields("annualuse").Value
-                lakeArr(Topnode) = lakeArr0(Topnode)
+                sngUse(Topnode) = usedataRs.Fields("annualuse").Value
+                sngUseAcc(Topnode) = sngUse(Topnode)
                 usedataRs.MoveNext()
             End While
             usedataRs.Close()
@@ -275,18 +275,18 @@ Partial Public Class frmMain
             For tmp = 1 To totHUCs
                 Topnode = FromArr(tmp, 0)
                 nextnode = FromArr(tmp, 1)
-                Dim hUCtoHUC As Single
-                hUCtoHUC = 1
+                Dim ReductionRate As Single
+                ReductionRate = 1
                 If (blnUseAdjust) Then
                     ' First-order decay over the HUC's travel time: exp(-0.693 / half-life in days
                     ' * hours / 24). Example: a half-life of 2 days and 48 hours of travel give
                     ' exp(-0.693), so about half of the upstream load reaches the next HUC.
-                    hUCtoHUC = Math.Exp(-0.693 / tmpT12 * t12Arr(Topnode) / 24)
+                    ReductionRate = Math.Exp(-0.693 / HLWD * sngTravelTime(Topnode) / 24)
                 End If
-                lakeArr([nextnode]) = lakeArr([nextnode]) + lakeArr([Topnode]) * hUCtoHUC
+                sngUseAcc(nextnode) = sngUseAcc(nextnode) + sngUseAcc(Topnode) * ReductionRate
                 ' Drainage area accumulates the same way as use, so the "acc" column is divided by
                 ' total upstream area rather than by the HUC's own area.
-                HUCArr1([nextnode]) = HUCArr1([nextnode]) + HUCArr1([Topnode])
+                sngAreaAcc(nextnode) = sngAreaAcc(nextnode) + sngAreaAcc(Topnode)
             Next
             '================================================================
 
@@ -296,20 +296,20 @@ Partial Public Class frmMain
                 nextnode = FromArr(tmp, 1)
                 If (obnNormalizeByFlow.Checked) Then
                     If (FlowArr(Topnode) = 0) Then
-                        lakeArr0(Topnode) = 0
+                        sngUse(Topnode) = 0
                     Else
-                        lakeArr0(Topnode) = lakeArr0(Topnode) / FlowArr(Topnode) / usetox0    'predhuc=ug/L
+                        sngUse(Topnode) = sngUse(Topnode) / FlowArr(Topnode) / toxic    'predhuc=ug/L
                     End If
                     If (AccFlowArr(Topnode) = 0) Then
-                        lakeArr(Topnode) = 0
+                        sngUseAcc(Topnode) = 0
                     Else
-                        lakeArr(Topnode) = lakeArr(Topnode) / AccFlowArr(Topnode) / usetox0
+                        sngUseAcc(Topnode) = sngUseAcc(Topnode) / AccFlowArr(Topnode) / toxic
                     End If
                 Else
                     ' Area-based normalization. Example: 50 of use in a 256 km2 HUC with a
                     ' benchmark of 0.5 gives 50 / (256 / 2.56) / 0.5 = 1.
-                    lakeArr0(Topnode) = lakeArr0(Topnode) / (HUCArr(Topnode) / 2.56) / usetox0    'predhuc=ug/L
-                    lakeArr(Topnode) = lakeArr(Topnode) / (HUCArr1(Topnode) / 2.56) / usetox0
+                    sngUse(Topnode) = sngUse(Topnode) / (sngArea(Topnode) / 2.56) / toxic    'predhuc=ug/L
+                    sngUseAcc(Topnode) = sngUseAcc(Topnode) / (sngAreaAcc(Topnode) / 2.56) / toxic
                 End If
             Next
             'save data to the OutTable
@@ -317,17 +317,17 @@ Partial Public Class frmMain
             While Not outRs.EOF
                 Topnode = outRs.Fields("FROM_NODE").Value
                 outRs.Edit()
-                outRs.Fields(colname).Value = lakeArr0(Topnode)
-                outRs.Fields(colname & "acc").Value = lakeArr(Topnode)
+                outRs.Fields(colname).Value = sngUse(Topnode)
+                outRs.Fields(colname & "acc").Value = sngUseAcc(Topnode)
                 outRs.Update()
                 outRs.MoveNext()
             End While
         Next
         outRs.Close()
         outRs = Nothing
-        ' After the loop iSite_Code holds the last code in the list, so only that chemical is
+        ' After the loop intChemCode holds the last code in the list, so only that chemical is
         ' passed to the report.
-        If (blnReport = True) Then ExportReportMapping(dbase, iSite_Code)
+        If (blnReport = True) Then ExportReportMapping(dbase, intChemCode)
     End Sub
 
     ''' <summary>

@@ -49,7 +49,7 @@ Partial Public Class frmMain
     End Sub
 
 
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         Version = 4
 
@@ -163,12 +163,12 @@ Partial Public Class frmMain
         Dim SolDis As Double    'Solubility in water
         Dim KOC As Double   ' Adsorption Coefficient (L/kg)
         Dim Hydro As Double
-        Dim Dsed As Double
+        Dim Aerobic As Double
         Dim HLWD As Double
         Dim AqPhot As Double
-        Dim HLW As Double
+        Dim Henry As Double
 
-        Dim tempD, tempHLW, VP As Double
+        Dim Fieldd, HLW, VP As Double
 
         ' 2. Ecotox
         Dim ACTL_SOL As Double
@@ -285,16 +285,15 @@ Partial Public Class frmMain
             ' Only positive vapour pressures are turned into log10, so the -9999 default stays far
             ' below the -4 volatility cut-off.
             If VP > 0 Then VP = Math.Log10(VP / 133322)
-            HLW = GetPROPvalue(rsFate, 25, -9999)
-            ' This variable holds the log10 of field 25 and is written to HENRY, while field 58 in
-            ' tempHLW is what goes to HLW. The flags below depend on this mapping.
-            If HLW > 0 Then HLW = Math.Log10(HLW)
+            Henry = GetPROPvalue(rsFate, 25, -9999)
+            ' Henry's law constant is kept as its log10; a missing value stays -9999.
+            If Henry > 0 Then Henry = Math.Log10(Henry)
 
-            Dsed = GetPROPvalue(rsFate, 29, 9999)
-            tempD = GetPROPvalue(rsFate, 35, 9999)
+            Aerobic = GetPROPvalue(rsFate, 29, 9999)
+            Fieldd = GetPROPvalue(rsFate, 35, 9999)
             ' if one of the two parameters is missing.
-            If Dsed = 9999 Then Dsed = tempD
-            If tempD = 9999 Then tempD = Dsed
+            If Aerobic = 9999 Then Aerobic = Fieldd
+            If Fieldd = 9999 Then Fieldd = Aerobic
 
             KOC = GetPROPvalue(rsFate, 41, -1)
             ' Field 45 is used only when field 41 is missing.
@@ -303,7 +302,7 @@ Partial Public Class frmMain
             AqPhot = GetPROPvalue(rsFate, 50, 9999)
             Hydro = GetPROPvalue(rsFate, 53, 9999)
             HLWD = GetPROPvalue(rsFate, 56, 9999)
-            tempHLW = GetPROPvalue(rsFate, 58, 9999)
+            HLW = GetPROPvalue(rsFate, 58, 9999)
 
             ' The -2 default halved gives -1, the same missing marker MinwithMissing skips, so any
             ' default change here must stay twice that marker.
@@ -338,13 +337,13 @@ Partial Public Class frmMain
             rsNew.Fields("SOL").Value = SolDis
             rsNew.Fields("KOC").Value = KOC
             rsNew.Fields("HYDRO").Value = Hydro
-            rsNew.Fields("AERO").Value = Dsed
-            rsNew.Fields("FD").Value = tempD
-            rsNew.Fields("HLW").Value = tempHLW
+            rsNew.Fields("AERO").Value = Aerobic
+            rsNew.Fields("FD").Value = Fieldd
+            rsNew.Fields("HLW").Value = HLW
             rsNew.Fields("HLWD").Value = HLWD
             rsNew.Fields("AQPHOT").Value = AqPhot
             rsNew.Fields("VP").Value = VP
-            rsNew.Fields("HENRY").Value = HLW
+            rsNew.Fields("HENRY").Value = Henry
             rsNew.Fields("logP").Value = LOGP
             rsNew.Fields("BEA").Value = BEA
             rsNew.Fields("BEC").Value = BEC
@@ -353,7 +352,7 @@ Partial Public Class frmMain
             ' QuickDeg is true if HYDRO<5, AERO<5, AQPHOT<1, HLW<1 or HLWD<5
             QuickDeg = False
             ' Missing inputs default to 9999 and so never make a chemical quick-degrading.
-            If Hydro < 5 Or Dsed < 5 Or AqPhot < 1 Or tempHLW < 1 Or HLWD < 5 Then QuickDeg = True
+            If Hydro < 5 Or Aerobic < 5 Or AqPhot < 1 Or HLW < 1 Or HLWD < 5 Then QuickDeg = True
             rsNew.Fields("QuickDeg").Value = QuickDeg
 
             i = 1
@@ -372,24 +371,24 @@ Partial Public Class frmMain
             RUNF_SOLB = False
             If KOC >= 100000 Then
                 RUNF_SOLB = True
-            ElseIf KOC >= 1000 And tempD <= 1 Then
+            ElseIf KOC >= 1000 And Fieldd <= 1 Then
                 RUNF_SOLB = True
             ElseIf SolDis > 0 Then
-                If SolDis < 0.5 And tempD < 35 Then RUNF_SOLB = True
+                If SolDis < 0.5 And Fieldd < 35 Then RUNF_SOLB = True
             End If
             rsNew.Fields("RUNF_SOLB").Value = RUNF_SOLB
 
             RUNF_SEDT = False
-            If tempD <= 1 Then
+            If Fieldd <= 1 Then
                 RUNF_SEDT = True
             ElseIf KOC > 0 Then
-                If tempD <= 2 And KOC <= 50 Then
+                If Fieldd <= 2 And KOC <= 50 Then
                     RUNF_SEDT = True
-                ElseIf tempD <= 4 And KOC <= 900 And SolDis >= 0.5 Then
+                ElseIf Fieldd <= 4 And KOC <= 900 And SolDis >= 0.5 Then
                     RUNF_SEDT = True
-                ElseIf tempD <= 40 And KOC <= 500 And SolDis >= 0.5 Then
+                ElseIf Fieldd <= 40 And KOC <= 500 And SolDis >= 0.5 Then
                     RUNF_SEDT = True
-                ElseIf tempD <= 40 And KOC <= 900 And SolDis >= 2 Then
+                ElseIf Fieldd <= 40 And KOC <= 900 And SolDis >= 2 Then
                     RUNF_SEDT = True
                 End If
             End If
@@ -411,12 +410,12 @@ Partial Public Class frmMain
             rsNew.Fields("VOLT_SOIL").Value = VOLT_SOIL
 
             VOLT_WATR = False
-            ' HLW is a log10 value here, and missing values stay -9999.
-            If HLW > 2 Then VOLT_WATR = True
+            ' Henry is a log10 value here, and missing values stay -9999.
+            If Henry > 2 Then VOLT_WATR = True
             rsNew.Fields("VOLT_WATR").Value = VOLT_WATR
 
             PERS_SOLB = False
-            If Hydro < 30 Or tempHLW < 1 Then PERS_SOLB = True
+            If Hydro < 30 Or HLW < 1 Then PERS_SOLB = True
             rsNew.Fields("PERS_SOLB").Value = PERS_SOLB
 
             PERS_SEDT = False

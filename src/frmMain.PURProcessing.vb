@@ -2,8 +2,6 @@ Imports System.Data.OleDb
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
-    'Required by the Windows Form Designer
-
     Private Sub obnWatershed_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles obnWatershed.CheckedChanged
         grpWatershedInfo.Enabled = obnWatershed.Checked
         If obnWatershed.Checked Then chkUseAdjust.Enabled = True

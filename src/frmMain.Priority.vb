@@ -20,7 +20,7 @@ Partial Public Class frmMain
         Dim MinBM1 As Single
         Dim DGarray As New ArrayList
         Dim DGarray1 As New ArrayList
-        Dim APMD_LRSK1, APMD_WATR1 As Boolean
+        Dim cutoff_2, cutoff_2B As Boolean
 
         ' A chemical without a PPDBsimple row has no degradate information.
         If rsPPDB.NoMatch Then Return False
@@ -67,11 +67,11 @@ Partial Public Class frmMain
                 End If
                 DGarray1.Clear()
                 DGarray1 = Phase2Decision(rsPPDB, APMD_LRSK, APMD_WATR)
-                APMD_LRSK1 = DGarray1(0)
-                APMD_WATR1 = DGarray1(1)
+                cutoff_2 = DGarray1(0)
+                cutoff_2B = DGarray1(1)
 
                 ' A degradate is skipped only when both flags from Phase2Decision are set.
-                If APMD_LRSK1 And APMD_WATR1 Then
+                If cutoff_2 And cutoff_2B Then
                     Continue For
                 End If
 

@@ -641,14 +641,7 @@ MsgAbort1:
         sw1 = Nothing
 
         ''    '### open output file
-        Dim objApplication As New Process
-        Dim TryProcess As ProcessStartInfo = New ProcessStartInfo(strCurrentDirectory & strTryFile)
-
-        ' Shell execution opens the page in the program registered for .htm files.
-        TryProcess.UseShellExecute = True
-        TryProcess.WindowStyle = ProcessWindowStyle.Normal
-        objApplication.StartInfo = TryProcess
-        ShellOpen(TryProcess.FileName)
+        ShellOpen(strCurrentDirectory & strTryFile)
 
     End Sub
 

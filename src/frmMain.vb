@@ -23,7 +23,7 @@ Partial Public Class frmMain
         Dim vcounty As Integer
         If arrCounty.Count > 0 Then
             For Each vcounty In arrCounty
-                strcounty = strcounty & CStr(vcounty) & ","
+                strcounty = strcounty & vcounty & ","
             Next
             ' Drops the trailing comma. An empty list leaves the text box empty.
             strcounty = strcounty.Substring(0, strcounty.Length - 1)
@@ -224,8 +224,8 @@ Partial Public Class frmMain
             YearPUR = CInt(Me.txtYearPUR.Text)
             ' Counts both end years. The next line clips the count so the oldest year read is
             ' 1990, matching the 1990 stop in ExportReportHead.
-            Years = CInt(YearPUR - CInt(Me.txtYearPURfrom.Text)) + 1 'num of years data req.
-            Years = Math.Min(Years, CInt(YearPUR - 1990 + 1))
+            Years = YearPUR - CInt(Me.txtYearPURfrom.Text) + 1 'num of years data req.
+            Years = Math.Min(Years, YearPUR - 1990 + 1)
             Dim rslt As Boolean = False
             ' Unless PURsummary sets rslt True, validation stops here and tmpmsg supplies the
             ' details.
@@ -246,7 +246,7 @@ Partial Public Class frmMain
                 'use-pattern ranking
                 If Me.chkProbability4UseRanking.Checked Then
                     tmpmsg = Me.txtProbability4UseRanking.Text
-                    pratio = tmpmsg.Split(CType(",", Char))
+                    pratio = tmpmsg.Split(","c)
                     If Not pratio.Length = 5 Then
                         MsgBox("Probabilities for pesticide use ranking are not in an appropriate format.", MsgBoxStyle.Critical)
                         blnOK = False
@@ -305,7 +305,7 @@ Partial Public Class frmMain
                         End If
                         ' A comma marks more than one HUC12. Mainstem analysis is switched off and
                         ' validation goes on.
-                        If Me.txtHUC12.Text.ToString.IndexOf(",") >= 0 And Me.chkMainstream.Checked Then
+                        If Me.txtHUC12.Text.IndexOf(",") >= 0 And Me.chkMainstream.Checked Then
                             tmpmsg = "Mainstem analysis is not allowed for mulitple HUC12's. "
                             tmpmsg = tmpmsg & "The program will continue without mainstream analysis."
                             MsgBox(tmpmsg)
@@ -372,7 +372,7 @@ EndSysIni:
         If Years = 1 Then
             tmpstr = tmpstr & YearPUR
         Else
-            tmpstr = tmpstr & CStr(YearPUR - (Years - 1)) & " ~ " & CStr(YearPUR)
+            tmpstr = tmpstr & YearPUR - (Years - 1) & " ~ " & YearPUR
         End If
         pWriter.WriteLine(tmpstr)
         pWriter.WriteLine("<br>PUR data version:")
@@ -382,8 +382,8 @@ EndSysIni:
         ' Each pPUR table in the range is expected to exist.
         For i = YearPUR To YearPUR - (Years - 1) Step -1
             If i < 1990 Then Exit For
-            QueryTB = "pPUR" & CStr(i)
-            tmpstr = "Year" & CStr(i) & " (" & TableFun.ReturnDateCreated(dbase, QueryTB) & ");  "
+            QueryTB = "pPUR" & i
+            tmpstr = "Year" & i & " (" & TableFun.ReturnDateCreated(dbase, QueryTB) & ");  "
             pWriter.WriteLine(tmpstr)
         Next
         If obnAcute.Checked Then
@@ -427,12 +427,12 @@ EndSysIni:
         ' each share, so the percentages may not add up to 100.
         For i = 4 To 1 Step -1
             tmpstr = "<li>use rate > " & SysFun.FS(UseCutValues(i), 10, 3, 2, False) & " lb[AI]/year (or selected months), score=" & i + 1
-            tmpstr = tmpstr & ", with " & CStr(tmpYear(i + 1)) & " chemicals (" & CStr(CInt(tmpYear(i + 1) / ISum * 100)) & "%)</li>"
+            tmpstr = tmpstr & ", with " & tmpYear(i + 1) & " chemicals (" & CInt(tmpYear(i + 1) / ISum * 100) & "%)</li>"
             pWriter.WriteLine(tmpstr)
         Next i
 
         tmpstr = "<li>use rate < " & SysFun.FS(UseCutValues(1), 10, 3, 2, False) & " lb[AI]/year (or selected months), score=1"
-        tmpstr = tmpstr & ", with " & CStr(tmpYear(1)) & " chemicals (" & CStr(CInt(tmpYear(1) / ISum * 100)) & "%)</li>"
+        tmpstr = tmpstr & ", with " & tmpYear(1) & " chemicals (" & CInt(tmpYear(1) / ISum * 100) & "%)</li>"
         pWriter.WriteLine(tmpstr)
 
         pWriter.WriteLine("</ul>")
@@ -532,13 +532,7 @@ EndSysIni:
         rst = Nothing
 
 
-        ' UseShellExecute opens the htm with the program registered for that file type.
-        Dim ProcessHTM As New System.Diagnostics.Process
-        Dim psi As New System.Diagnostics.ProcessStartInfo(p & htmName)
-        psi.UseShellExecute = True
-        psi.WindowStyle = System.Diagnostics.ProcessWindowStyle.Normal
-        ProcessHTM.StartInfo = psi
-        ShellOpen(psi.FileName)
+        ShellOpen(p & htmName)
     End Sub
 
     Private Function CleanToxixityValue(ByVal x As String, ByRef strFlag As String) As Double
@@ -580,14 +574,14 @@ EndSysIni:
         Dim dbase As DAO.Database
         Dim AIrst As DAO.Recordset, Mrst As DAO.Recordset
         Dim intChemCode As Integer
-        Dim AddAI, rowValue1, rowValue2 As Double
+        Dim tmp, rowValue1, rowValue2 As Double
         Dim vntField As String
         Dim strFlag1, strFlag2 As String
         Dim strFields1() As String
         Dim strFields2() As String
 
         Dim MastName As String = "Benchmark20170707"
-        Dim vntSite1, vntSite2 As String
+        Dim curBM, flag As String
         strFields1 = {"Acute1", "Acute3", "Acute5", "Acute6"}
         strFields2 = {"Chronic2", "Chronic4"}
 
@@ -599,7 +593,7 @@ EndSysIni:
             rowValue2 = Double.NaN
             strFlag1 = Nothing
             strFlag2 = Nothing
-            vntSite2 = Nothing
+            flag = Nothing
             ' Rows without a chem_code or without a match in the benchmark table are skipped and
             ' keep their current BMA/BMC values.
             If AIrst.Fields("chem_code").Value Is System.DBNull.Value Then
@@ -616,34 +610,34 @@ EndSysIni:
             '1)
             For Each vntField In strFields1
                 If Mrst.Fields(vntField).Value Is System.DBNull.Value Then Continue For
-                vntSite1 = Mrst.Fields(vntField).Value
-                ' CleanToxixityValue resets vntSite2 on each call, so the flag belongs only to
+                curBM = Mrst.Fields(vntField).Value
+                ' CleanToxixityValue resets flag on each call, so the flag belongs only to
                 ' this field.
-                AddAI = CleanToxixityValue(vntSite1, vntSite2)
+                tmp = CleanToxixityValue(curBM, flag)
                 ' Keeps the lowest acute value and its flag. A NaN first value is replaced by the
                 ' next one, and a later NaN never wins because comparisons with NaN are False. On
                 ' a tie the earlier field's flag is kept.
                 If Double.IsNaN(rowValue1) Then
-                    rowValue1 = AddAI
-                    strFlag1 = vntSite2
+                    rowValue1 = tmp
+                    strFlag1 = flag
                 Else
-                    If AddAI < rowValue1 Then
-                        rowValue1 = AddAI
-                        strFlag1 = vntSite2
+                    If tmp < rowValue1 Then
+                        rowValue1 = tmp
+                        strFlag1 = flag
                     End If
                 End If
             Next
             For Each vntField In strFields2
                 If Mrst.Fields(vntField).Value Is System.DBNull.Value Then Continue For
-                vntSite1 = Mrst.Fields(vntField).Value
-                AddAI = CleanToxixityValue(vntSite1, vntSite2)
+                curBM = Mrst.Fields(vntField).Value
+                tmp = CleanToxixityValue(curBM, flag)
                 If Double.IsNaN(rowValue2) Then
-                    rowValue2 = AddAI
-                    strFlag2 = vntSite2
+                    rowValue2 = tmp
+                    strFlag2 = flag
                 Else
-                    If AddAI < rowValue2 Then
-                        rowValue2 = AddAI
-                        strFlag2 = vntSite2
+                    If tmp < rowValue2 Then
+                        rowValue2 = tmp
+                        strFlag2 = flag
                     End If
                 End If
             Next
