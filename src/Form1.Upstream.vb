@@ -526,7 +526,7 @@ Partial Public Class Form1
                 If Not exists Then Continue For
                 ' firsttable is true only for the first file found; every later file goes into the
                 ' same staging table.
-                TableFun.myImportTablefromCVS(dbase, nfolder, firsttable, strFolder, strName, "txt")
+                TableFun.myImportTablefromCSV(dbase, nfolder, firsttable, strFolder, strName, "txt")
 
                 If firsttable Then firsttable = False
 

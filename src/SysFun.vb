@@ -51,14 +51,14 @@ Module SysFun
             strScientific = "E-"
         End If
 
-        Dim flag2 As Integer
-        For flag2 = 1 To SciDecLen
+        Dim i As Integer
+        For i = 1 To SciDecLen
             strScientific &= "0"
         Next
 
         Dim strNormal As String = "0."
-        Dim flag As Integer
-        For flag = 1 To DecLen
+        Dim j As Integer
+        For j = 1 To DecLen
             strNormal &= "0"
         Next
 
@@ -95,12 +95,12 @@ Module SysFun
             Return y(n)
         Else
             Dim a As Double = p * (n - 1) + 1.0#
-            Dim floora As Double
+            Dim fraction As Double
             Dim g As Integer
             g = Math.Floor(a)
-            floora = a - g
+            fraction = a - g
 
-            Return (y(g + 1) - y(g)) * floora + y(g)
+            Return (y(g + 1) - y(g)) * fraction + y(g)
         End If
 
     End Function

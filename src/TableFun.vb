@@ -296,7 +296,7 @@ Module TableFun
     ''' '#': data and csv give [data#csv]. When appending, the file's columns must fit the existing
     ''' table.
     ''' </summary>
-    Public Sub myImportTablefromCVS(ByVal dbase As DAO.Database, ByVal TableName As String, ByVal blnNewTable As Boolean _
+    Public Sub myImportTablefromCSV(ByVal dbase As DAO.Database, ByVal TableName As String, ByVal blnNewTable As Boolean _
                                , ByVal FilePath As String, ByVal FileNameWOextension As String, ByVal Extension As String)
         Dim strSQL As String
         If blnNewTable Then
@@ -308,7 +308,7 @@ Module TableFun
         dbase.Execute(strSQL)
     End Sub
 
-    Public Sub myLinkTablefromCVS(ByVal dbase As DAO.Database, ByVal TableName As String _
+    Public Sub myLinkTablefromCSV(ByVal dbase As DAO.Database, ByVal TableName As String _
                                   , ByVal FilePath As String, ByVal FileName As String)
 
         Dim tdf As DAO.TableDef

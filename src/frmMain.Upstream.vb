@@ -496,7 +496,7 @@ Partial Public Class frmMain
         Dim bNewTable As Boolean = True
         For Each strfile In strFiles
             strfile = Path.GetFileNameWithoutExtension(strfile)
-            myImportTablefromCVS(dbase, TmpTablename, bNewTable, strPath, strfile, "txt")
+            myImportTablefromCSV(dbase, TmpTablename, bNewTable, strPath, strfile, "txt")
             If bNewTable Then bNewTable = False
         Next
 
