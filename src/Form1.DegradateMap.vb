@@ -88,7 +88,6 @@ generatemw:
     End Sub
 
     Private Sub ProjectHomepageToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ProjectHomepageToolStripMenuItem.Click
-        Dim allDataMDBpath As String = My.Computer.FileSystem.CurrentDirectory & "\"
         System.Diagnostics.Process.Start("http://www.surface-water.example/docs/emon/surfwtr/monitoring_methods.htm")
     End Sub
 

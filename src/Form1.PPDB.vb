@@ -169,7 +169,6 @@ Partial Public Class Form1
     Private Sub ViewHelpToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ViewHelpToolStripMenuItem.Click
 
 
-        Dim strCurPath As String = My.Computer.FileSystem.CurrentDirectory & "\"
         Process.Start("http://www.pesticide-agency.example/docs/surfwtr/swpp/priority_manual30.pdf")
 
 

@@ -93,7 +93,6 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub ViewHelpToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ViewHelpToolStripMenuItem.Click
-        Dim curdir As String = My.Computer.FileSystem.CurrentDirectory & "\"
         ShellOpen("http://www.docs.example/swpp/priority_manual30.pdf")
     End Sub
 

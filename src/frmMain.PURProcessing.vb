@@ -143,8 +143,6 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub ProjectHomepageToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ProjectHomepageToolStripMenuItem.Click
-        Dim strPath As String
-        strPath = My.Computer.FileSystem.CurrentDirectory & "\"
         ShellOpen("http://www.agency.example/docs/emon/surfwtr/monitoring_methods.htm")
     End Sub
 
