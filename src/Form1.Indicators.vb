@@ -429,7 +429,7 @@ Partial Public Class Form1
         Dim Region As String
         Dim TotalTable As String
         Dim rsTemp As DAO.Recordset
-        Dim rsBM As DAO.Recordset
+        Dim usetoxrs As DAO.Recordset
         MONI_SITE = (txtMONISITE.Text)
         MONI_COUNTY = Nothing
         ' A site code takes precedence; the county list is used only when the site box is empty.
@@ -467,15 +467,15 @@ Partial Public Class Form1
         End If
         dbase.Execute(sql)
         rsEx = dbase.OpenRecordset(TableName, RecordsetTypeEnum.dbOpenDynaset)
-        rsBM = dbase.OpenRecordset("usetox", RecordsetTypeEnum.dbOpenDynaset)
+        usetoxrs = dbase.OpenRecordset("usetox", RecordsetTypeEnum.dbOpenDynaset)
         Dim DetectMin As Double = 0.999
-        While Not rsBM.EOF
-            chem = rsBM.Fields("CHEM_CODE").Value
-            benchmark = rsBM.Fields("benchmark").Value
+        While Not usetoxrs.EOF
+            chem = usetoxrs.Fields("CHEM_CODE").Value
+            benchmark = usetoxrs.Fields("benchmark").Value
             ' Chemicals without a positive benchmark keep whatever DFlocal and BElocal they
             ' already had.
             If benchmark <= 0 Then
-                rsBM.MoveNext()
+                usetoxrs.MoveNext()
                 Continue While
             End If
             temp = 0
@@ -513,11 +513,11 @@ Partial Public Class Form1
             End If
 
             rsEx.Update(UpdateTypeEnum.dbUpdateRegular, False)
-            rsBM.MoveNext()
+            usetoxrs.MoveNext()
         End While
 
-        rsBM.Close()
-        rsBM = Nothing
+        usetoxrs.Close()
+        usetoxrs = Nothing
         rsEx.Close()
         rsEx = Nothing
         ' The table list is refreshed so the table created through SQL is known before it is
@@ -551,8 +551,8 @@ Partial Public Class Form1
         Dim monistate As Integer
 
         Dim minBenchmark As Double
-        Dim CountyTotal As Integer
-        Dim concToUse, concTotal As Double
+        Dim limitation As Integer
+        Dim concToUse, KeyCompare As Double
         Dim Table(3) As String
         Dim Region As String
         Dim TotalTable As String
@@ -562,18 +562,18 @@ Partial Public Class Form1
         Table(2) = "SURFtmp"
         Table(3) = "CEDENtmp"
         strYear = " (year1 between " & YearPUR - Years + 1 & " and " & YearPUR & ")"
-        CountyTotal = 100
-        Dim DetectMin As Double = 0.999
+        limitation = 100
+        Dim percentile As Double = 0.999
         Dim sARYCounty() As String
         sqls2 = Nothing
 
         If blnCounty Then
             COUNTY = txtPURCounty.Text
             sARYCounty = COUNTY.Split(",")
-            ' A source counts only with more than CountyTotal samples: 100 statewide, or 20 per
+            ' A source counts only with more than limitation samples: 100 statewide, or 20 per
             ' selected county capped at 100. Example: three counties need more than 60 samples;
             ' six or more need more than 100.
-            CountyTotal = Min(100, 20 * sARYCounty.Count)
+            limitation = Min(100, 20 * sARYCounty.Count)
             sqls2 = " and county_cd in (" & COUNTY & ")"
         End If
         ' The three "1" tables are made with SELECT INTO and deleted only at the end, so they must
@@ -606,9 +606,9 @@ Partial Public Class Form1
                 Else
                     total = H2Orec.Length
                 End If
-                If total > CountyTotal Then
-                    concTotal = SysFun.percentile(H2Orec, DetectMin)
-                    If concTotal > minBenchmark Then
+                If total > limitation Then
+                    KeyCompare = SysFun.percentile(H2Orec, percentile)
+                    If KeyCompare > minBenchmark Then
                         flag(i) = 1
                     Else
                         flag(i) = -1

@@ -8,12 +8,6 @@ Imports System.EventArgs
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-    '   version
-
-#Region "public variables"
-
-#End Region
-
     Public Sub receivecounty(ByVal newCounty As System.Collections.ArrayList)
 
         arrCounty = New System.Collections.ArrayList
@@ -275,10 +269,10 @@ Partial Public Class Form1
 
     Private Sub ExportReportHead(ByVal dbase As DAO.Database, ByVal ReportTableName As String, ByVal pWriter As System.IO.StreamWriter)
 
-        Dim sSQL As String, MaxSS As Integer, strTmp As String
-        Dim CombinedCA() As Integer
+        Dim sSQL As String, totAIs As Integer, strTmp As String
+        Dim AIsInRank() As Integer
         Dim rset As DAO.Recordset, ItemCount As Integer
-        Dim itmp As Integer, i As Integer
+        Dim rank As Integer, i As Integer
 
         pWriter.WriteLine("<br>" & "-------------------------------------------------")
         pWriter.WriteLine("<b><br>" & "Monitoring Prioritization, Version " & Version & ", Report Summary:<br>")
@@ -342,15 +336,15 @@ Partial Public Class Form1
         If chkDegradateTox.Checked Then strTmp = "On"
         pWriter.WriteLine("<br>" & "Prioritization for pesticide degradates: " & strTmp)
 
-        ' This counts chemicals per use rank. The rank indexes CombinedCA directly, so it must lie
-        ' in 0..5. MaxSS is the total used for the percentages.
+        ' This counts chemicals per use rank. The rank indexes AIsInRank directly, so it must lie
+        ' in 0..5. totAIs is the total used for the percentages.
         rset = dbase.OpenRecordset("select annualuserank,count(annualuserank) as AIsInRank from AGCA group by annualuserank")
-        ReDim CombinedCA(5)
-        MaxSS = 0
+        ReDim AIsInRank(5)
+        totAIs = 0
         Do While Not rset.EOF
-            itmp = rset.Fields("annualuserank").Value
-            CombinedCA(itmp) = rset.Fields("AIsInRank").Value
-            MaxSS = MaxSS + CombinedCA(itmp)
+            rank = rset.Fields("annualuserank").Value
+            AIsInRank(rank) = rset.Fields("AIsInRank").Value
+            totAIs = totAIs + AIsInRank(rank)
             rset.MoveNext()
         Loop
         rset.Close()
@@ -363,11 +357,11 @@ Partial Public Class Form1
         ' 7 of 50 chemicals prints as 14%.
         For i = 4 To 1 Step -1
             strTmp = "<li>use rate > " & SysFun.FS(UseCutValues(i), 10, 3, 2, False) & " lb[AI]/year (or selected months), score=" & i + 1
-            strTmp = strTmp & ", with " & CombinedCA(i + 1) & " chemicals (" & CInt(CombinedCA(i + 1) / MaxSS * 100) & "%)</li>"
+            strTmp = strTmp & ", with " & AIsInRank(i + 1) & " chemicals (" & CInt(AIsInRank(i + 1) / totAIs * 100) & "%)</li>"
             pWriter.WriteLine(strTmp)
         Next
         strTmp = "<li>use rate < " & SysFun.FS(UseCutValues(1), 10, 3, 2, False) & " lb[AI]/year (or selected months), score=" & 1
-        strTmp = strTmp & ", with " & CombinedCA(1) & " chemicals (" & CInt(CombinedCA(1) / MaxSS * 100) & "%)</li>"
+        strTmp = strTmp & ", with " & AIsInRank(1) & " chemicals (" & CInt(AIsInRank(1) / totAIs * 100) & "%)</li>"
         pWriter.WriteLine(strTmp)
         pWriter.WriteLine("</ul>")
         pWriter.WriteLine("<br>Region of interest (by county codes, sampling site, or hydro-unit): " & strAOI)

@@ -341,9 +341,9 @@ EndSysIni:
         'purpose: return the report (htm file) header generally for the analysis
         Dim tmpmsg As String, temp As String
         Dim rst As DAO.Recordset
-        Dim v(), i As Integer, res As Integer
-        Dim ISum As Integer
-        Dim tmpYear() As Integer
+        Dim v(), i As Integer, rank As Integer
+        Dim totAIs As Integer
+        Dim AIsInRank() As Integer
 
         pWriter.WriteLine("<br>-------------------------------------------------")
         pWriter.WriteLine("<b><br>Monitoring Prioritization, Version " & Version & ", Report Summary:<br>")
@@ -409,12 +409,12 @@ EndSysIni:
 
         rst = dbase.OpenRecordset("select annualuserank,count(annualuserank) as AIsInRank from AGCA group by annualuserank")
         ' Indexed by annualuserank, so ranks must lie in 0..5. Only ranks 1..5 are reported below.
-        ReDim tmpYear(5)
-        ISum = 0
+        ReDim AIsInRank(5)
+        totAIs = 0
         Do Until rst.EOF
-            res = rst.Fields("annualuserank").Value
-            tmpYear(res) = rst.Fields("AIsInRank").Value
-            ISum = ISum + tmpYear(res)
+            rank = rst.Fields("annualuserank").Value
+            AIsInRank(rank) = rst.Fields("AIsInRank").Value
+            totAIs = totAIs + AIsInRank(rank)
             rst.MoveNext()
         Loop
         rst.Close()
@@ -427,12 +427,12 @@ EndSysIni:
         ' each share, so the percentages may not add up to 100.
         For i = 4 To 1 Step -1
             tmpstr = "<li>use rate > " & SysFun.FS(UseCutValues(i), 10, 3, 2, False) & " lb[AI]/year (or selected months), score=" & i + 1
-            tmpstr = tmpstr & ", with " & tmpYear(i + 1) & " chemicals (" & CInt(tmpYear(i + 1) / ISum * 100) & "%)</li>"
+            tmpstr = tmpstr & ", with " & AIsInRank(i + 1) & " chemicals (" & CInt(AIsInRank(i + 1) / totAIs * 100) & "%)</li>"
             pWriter.WriteLine(tmpstr)
         Next i
 
         tmpstr = "<li>use rate < " & SysFun.FS(UseCutValues(1), 10, 3, 2, False) & " lb[AI]/year (or selected months), score=1"
-        tmpstr = tmpstr & ", with " & tmpYear(1) & " chemicals (" & CInt(tmpYear(1) / ISum * 100) & "%)</li>"
+        tmpstr = tmpstr & ", with " & AIsInRank(1) & " chemicals (" & CInt(AIsInRank(1) / totAIs * 100) & "%)</li>"
         pWriter.WriteLine(tmpstr)
 
         pWriter.WriteLine("</ul>")
