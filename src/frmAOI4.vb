@@ -211,7 +211,7 @@ Public Class frmAOI4
     ''' <summary>
     ''' Closing this last page also closes the earlier wizard pages.
     ''' </summary>
-    Private Sub frmAIO4_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+    Private Sub frmAOI4_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         Call FinalizedAOI()
     End Sub
 
