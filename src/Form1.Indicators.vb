@@ -570,7 +570,7 @@ Partial Public Class Form1
         If blnCounty Then
             COUNTY = txtPURCounty.Text
             sARYCounty = COUNTY.Split(",")
-            ' A source counts only with more than limitation samples: 100 statewide, or 20 per
+            ' A source counts only when its samples exceed limitation: 100 statewide, or 20 per
             ' selected county capped at 100. Example: three counties need more than 60 samples;
             ' six or more need more than 100.
             limitation = Min(100, 20 * sARYCounty.Count)
